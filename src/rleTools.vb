@@ -200,7 +200,7 @@ nextreps:
 
 
     Public Function decodeRLEnew(ByRef filetoRLE() As Byte, ByRef curFile As rleFile)
-        Dim reddytime As Double = Timer
+        Dim reddytime As Double = DateAndTime.Timer
 
         Dim file1 As List(Of Byte) = filetoRLE.ToList      'bytes to RLE
         Dim rleFile As New List(Of Byte)      'rle file init
@@ -328,7 +328,7 @@ nextreps:
             End If
         Next
 
-        Debug.WriteLine(Timer - reddytime)
+        Debug.WriteLine(DateAndTime.Timer - reddytime)
 
         ' Bytes 4 to 7 receive the size before padding; 13 bytes are padded to 16 but recorded as
         ' 13. The decoders stop reading at this value.
@@ -347,7 +347,7 @@ nextreps:
     End Function
 
     Public Function decodeRLE2images(ByRef filetoRLE() As Byte, ByRef curFile As rleFile)
-        Dim reddytime As Double = Timer
+        Dim reddytime As Double = DateAndTime.Timer
 
         Dim file1 As List(Of Byte) = filetoRLE.ToList      'bytes to RLE
         Dim rleFile As New List(Of Byte)      'rle file init
@@ -413,7 +413,7 @@ nextreps:
 
         Next
 
-        Debug.WriteLine(Timer - reddytime & " - " & rleFile.Count & " bytes")
+        Debug.WriteLine(DateAndTime.Timer - reddytime & " - " & rleFile.Count & " bytes")
         rleFile(4) = BitConverter.GetBytes(rleFile.Count)(0)
         rleFile(5) = BitConverter.GetBytes(rleFile.Count)(1)
         rleFile(6) = BitConverter.GetBytes(rleFile.Count)(2)

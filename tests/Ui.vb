@@ -1,0 +1,113 @@
+Imports System.Reflection
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs a test's body as a user works the program: on its own UI thread (the program's default
+''' form instances belong to the thread that reaches them), answering the message boxes and file
+''' dialogs that a handler opens the way a user would.
+''' </summary>
+Public Module Ui
+    ''' <summary>The texts of the message boxes answered since the last Click or Act.</summary>
+    Public Said As New List(Of String)
+    Private Pending As New Queue(Of String)
+
+    Public Sub Run(body As Action)
+        Dim failure As Exception = Nothing
+        Dim t As New Thread(Sub()
+                                Try
+                                    Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ru-RU")
+                                    body()
+                                Catch ex As Exception
+                                    failure = ex
+                                Finally
+                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+                                        f.Dispose()
+                                    Next
+                                End Try
+                            End Sub)
+        t.SetApartmentState(ApartmentState.STA)
+        t.Start()
+        If Not t.Join(TimeSpan.FromMinutes(5)) Then Throw New TimeoutException("UI thread did not finish")
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    End Sub
+
+    ''' <summary>The main window, shown, as the program's code reaches it (Form1.…).</summary>
+    Public Function Main() As renbeRel.Form1
+        Dim f = renbeRel.My.MyProject.Forms.Form1
+        If Not f.Visible Then f.Show()
+        Return f
+    End Function
+
+    Public Function Click(button As Button, ParamArray answers() As String) As List(Of String)
+        Return Act(Sub() button.PerformClick(), answers)
+    End Function
+
+    ''' <summary>
+    ''' Does what a user does and answers each dialog it opens, in order: a message box gets the
+    ''' button of that text ("OK", "Yes", "No"); a file dialog gets the path (or several paths)
+    ''' typed into its name box and its Open or Save button. Returns the message box texts.
+    ''' </summary>
+    Public Function Act(action As Action, ParamArray answers() As String) As List(Of String)
+        Said = New List(Of String)
+        Pending = New Queue(Of String)(answers)
+        Dim unexpected As String = Nothing
+        Dim tm As New Windows.Forms.Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                Try
+                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+                                        If Not f.Modal OrElse Not f.Visible Then Continue For
+                                        Dim answer As String = If(Pending.Count > 0, Pending.Dequeue(), Nothing)
+                                        If answer Is Nothing Then unexpected = DescribeDialog(f)
+                                        AnswerDialog(f, answer)
+                                        Exit For
+                                    Next
+                                Catch ex As Exception
+                                    unexpected = ex.ToString
+                                End Try
+                            End Sub
+        tm.Start()
+        Try
+            action()
+        Finally
+            tm.Stop()
+            tm.Dispose()
+        End Try
+        If unexpected IsNot Nothing Then Throw New Exception("Unanswered dialog: " & unexpected & " after " & String.Join(" | ", Said))
+        If Pending.Count > 0 Then Throw New Exception(Pending.Count & " answers left unused; said: " & String.Join(" | ", Said))
+        Return Said
+    End Function
+
+    Private Function DescribeDialog(f As Form) As String
+        Dim text = MessageText(f)
+        Return f.GetType.Name & " '" & f.Text & "' " & text
+    End Function
+
+    Private Function MessageText(f As Form) As String
+        If Not f.GetType.Name.Contains("MessageBox") Then Return Nothing
+        Dim fld = f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Return CStr(fld.GetValue(f))
+    End Function
+
+    Private Sub AnswerDialog(f As Form, answer As String)
+        Dim text = MessageText(f)
+        Dim buttons = f.Controls.OfType(Of Button)().ToList
+        If text IsNot Nothing Then
+            Said.Add(text)
+            Dim b = buttons.FirstOrDefault(Function(x) x.Text = answer)
+            If b Is Nothing Then b = buttons.First
+            b.PerformClick()
+        Else
+            ' A file dialog: a cancelled one gets Cancel.
+            If answer Is Nothing OrElse answer = "Cancel" Then
+                buttons.First(Function(x) x.Text = "Cancel").PerformClick()
+                Return
+            End If
+            Dim label = f.Controls.OfType(Of Label)().First(Function(l) l.Text = "File name:")
+            Dim nameBox = f.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType Is GetType(ComboBox)).OrderBy(Function(c) Math.Abs(c.Top - label.Top)).First
+            nameBox.Text = answer
+            buttons.First(Function(x) x.Text = "Open" OrElse x.Text = "Save").PerformClick()
+        End If
+    End Sub
+End Module
