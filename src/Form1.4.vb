@@ -185,7 +185,11 @@ Partial Public Class Form1
         For F As Integer = 0 To binFile.Count - 1
             Dim Res As Byte()
             If decodeOnSearch.Checked = True Then
-                Res = rle.Unrle(binFile(F).Bytes).ToArray
+                Select Case binFile(F).Compr
+                    Case 0 : Res = rle.UnrleNocompr(binFile(F).Bytes).ToArray
+                    Case 1 : Res = rle.Unrle2(binFile(F).Bytes).ToArray
+                    Case Else : Res = rle.Unrle(binFile(F).Bytes).ToArray
+                End Select
             Else
                 Res = binFile(F).Bytes.ToArray
             End If

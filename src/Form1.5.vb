@@ -235,7 +235,7 @@ Partial Public Class Form1
         Next
         sortedItm.Sort(Function(x, y) x.Sector.CompareTo(y.Sector))
         For Each it In sortedItm
-            Dim Secs As Integer = it.Sizw / 2048
+            Dim Secs As Integer = it.Sizw \ 2048
             If (it.Sizw Mod 2048) > 0 Then Secs += 1
             SortedFileList.Items.Add(it.FileID.ToString("D4") & " Sec: " & it.Sector & " - " & it.Sector + Secs & " (" & Secs & ")")
         Next

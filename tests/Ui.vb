@@ -13,8 +13,18 @@ Public Module Ui
     Public Said As New List(Of String)
     Private Pending As New Queue(Of String)
 
+    ''' <summary>
+    ''' Runs body on a new UI thread, in a new empty working directory (where the program's
+    ''' hard-coded D:\… paths are names), with the Cyrillic culture the program's texts need.
+    ''' </summary>
     Public Sub Run(body As Action)
         Dim failure As Exception = Nothing
+        Dim home = Environment.CurrentDirectory
+        Dim work = IO.Path.Combine(IO.Path.GetTempPath(), "renbeRel-test-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(work)
+        ' Mono's file dialogs fall back to the desktop folder when the one they remember is gone.
+        IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
+        Environment.CurrentDirectory = work
         Dim t As New Thread(Sub()
                                 Try
                                     Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ru-RU")
@@ -27,9 +37,12 @@ Public Module Ui
                                     Next
                                 End Try
                             End Sub)
+        t.IsBackground = True
         t.SetApartmentState(ApartmentState.STA)
         t.Start()
         If Not t.Join(TimeSpan.FromMinutes(5)) Then Throw New TimeoutException("UI thread did not finish")
+        Environment.CurrentDirectory = home
+        IO.Directory.Delete(work, True)
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
 
@@ -39,6 +52,14 @@ Public Module Ui
         If Not f.Visible Then f.Show()
         Return f
     End Function
+
+    ''' <summary>
+    ''' A key pressed while control has the focus: raises its KeyDown as the control does on a key
+    ''' (Xvfb has no window manager to give the window the keyboard focus that SendKeys needs).
+    ''' </summary>
+    Public Sub PressKey(control As Control, key As Keys)
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {New KeyEventArgs(key)})
+    End Sub
 
     Public Function Click(button As Button, ParamArray answers() As String) As List(Of String)
         Return Act(Sub() button.PerformClick(), answers)
@@ -54,18 +75,25 @@ Public Module Ui
         Pending = New Queue(Of String)(answers)
         Dim unexpected As String = Nothing
         Dim tm As New Windows.Forms.Timer With {.Interval = 50}
+        ' Dialogs closed earlier may still stand in OpenForms for a while: they are not answered.
+        Dim answered As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form))
+        ' A dialog is answered after the tick returns (BeginInvoke), so that the timer ticks
+        ' again for a message box that the answer itself opens.
         AddHandler tm.Tick, Sub()
-                                Try
-                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-                                        If Not f.Modal OrElse Not f.Visible Then Continue For
-                                        Dim answer As String = If(Pending.Count > 0, Pending.Dequeue(), Nothing)
-                                        If answer Is Nothing Then unexpected = DescribeDialog(f)
-                                        AnswerDialog(f, answer)
-                                        Exit For
-                                    Next
-                                Catch ex As Exception
-                                    unexpected = ex.ToString
-                                End Try
+                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+                                    If Not f.Modal OrElse Not f.Visible OrElse answered.Contains(f) Then Continue For
+                                    answered.Add(f)
+                                    Dim answer As String = If(Pending.Count > 0, Pending.Dequeue(), Nothing)
+                                    If answer Is Nothing Then unexpected = DescribeDialog(f)
+                                    f.BeginInvoke(Sub()
+                                                      Try
+                                                          AnswerDialog(f, answer)
+                                                      Catch ex As Exception
+                                                          unexpected = ex.ToString
+                                                      End Try
+                                                  End Sub)
+                                    Exit For
+                                Next
                             End Sub
         tm.Start()
         Try
@@ -74,14 +102,14 @@ Public Module Ui
             tm.Stop()
             tm.Dispose()
         End Try
-        If unexpected IsNot Nothing Then Throw New Exception("Unanswered dialog: " & unexpected & " after " & String.Join(" | ", Said))
+        If unexpected IsNot Nothing Then Throw New Exception("Unanswered dialog: " & unexpected & " after " & String.Join(" | ", Said).Replace(vbCrLf, " "))
         If Pending.Count > 0 Then Throw New Exception(Pending.Count & " answers left unused; said: " & String.Join(" | ", Said))
         Return Said
     End Function
 
     Private Function DescribeDialog(f As Form) As String
         Dim text = MessageText(f)
-        Return f.GetType.Name & " '" & f.Text & "' " & text
+        Return f.GetType.Name & " '" & f.Text & "' " & If(text, "").Replace(vbCrLf, " ")
     End Function
 
     Private Function MessageText(f As Form) As String
@@ -106,8 +134,9 @@ Public Module Ui
             End If
             Dim label = f.Controls.OfType(Of Label)().First(Function(l) l.Text = "File name:")
             Dim nameBox = f.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType Is GetType(ComboBox)).OrderBy(Function(c) Math.Abs(c.Top - label.Top)).First
+            Dim okButton = buttons.First(Function(x) x.Text = "Open" OrElse x.Text = "Save")
             nameBox.Text = answer
-            buttons.First(Function(x) x.Text = "Open" OrElse x.Text = "Save").PerformClick()
+            okButton.PerformClick()
         End If
     End Sub
 End Module
