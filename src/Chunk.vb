@@ -395,7 +395,7 @@ Public Class pngImage
                     Dim cur As Integer = imgData(i)
                     Dim prevYline As Integer = imgData(i - Width - 1)
                     ' The first byte has no left neighbour, so only half of the up byte is added.
-                    imgData(i) = (cur + prevYline / 2) And 255
+                    imgData(i) = (cur + prevYline \ 2) And 255
                     For x = 1 To Width - 1
                         cur = imgData(i + x)
                         prevYline = imgData(i + x - Width - 1)

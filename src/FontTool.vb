@@ -308,7 +308,15 @@ Public Class ISOTools
         Return F
     End Function
     Public Sub ReallocateDown(ByVal ISOname As String, ByRef fileInf As List(Of fileInfo), ByVal StartFile As Integer, ByVal BySectors As Integer)
-
-
+        ' Every file is read before any is written, so a moved file cannot overwrite one still
+        ' unread.
+        For i As Integer = StartFile To fileInf.Count - 1
+            fileInf(i).Data = getCDfile(ISOname, fileInf(i).Sector, fileInf(i).Sizw)
+        Next
+        For i As Integer = StartFile To fileInf.Count - 1
+            fileInf(i).Sector += BySectors
+            saveCDfile(ISOname, fileInf(i).Sector, fileInf(i).Data.Count, fileInf(i).Data.ToArray())
+        Next
+        UpdateFileListTable(ISOname, fileInf)
     End Sub
 End Class

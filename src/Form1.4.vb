@@ -213,8 +213,8 @@ Partial Public Class Form1
         If OpenFileDialog1.ShowDialog <> Windows.Forms.DialogResult.OK Then Exit Sub
         OpenFileDialog1.Multiselect = False
         Dim txtT As New ScriptTools
-        Dim WavTOrle As New List(Of Byte)
         For Each File As String In OpenFileDialog1.FileNames
+            Dim WavTOrle As New List(Of Byte)
             ' The file name must read CDindex_binFileindex_type_Compr. With fewer than four
             ' underscore parts, or a non-numeric part, CInt or the indexing throws.
             Dim Fexact = Split(Path.GetFileNameWithoutExtension(File), "_")

@@ -290,7 +290,7 @@ Partial Public Class Form1
                 MsgBox("Select File From CD and Proper file to import! IDs not equal!" & vbNewLine & "" & fil, MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly)
                 Exit Sub
             End If
-            Dim pimg = My.Computer.FileSystem.ReadAllBytes(OpenFileDialog1.FileName).ToList
+            Dim pimg = My.Computer.FileSystem.ReadAllBytes(fil).ToList
             Dim rf = binFile(id2)
             Dim asd As New pngImage
             asd.InitBitMap(fil)

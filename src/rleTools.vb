@@ -554,9 +554,9 @@ nextreps:
                 reps = 1
                 prevbuff = fil(c)
             End If
-            ' The Else branch never runs after the final byte, so a run reaching the end is
-            ' recorded here.
-            If prevbuff = fil(c) And reps < (128 + 2) And c = fil.Count - 1 Then repeatPattern.Add(New RepeatElem With {.Byt = prevbuff, .index = last_c_reps, .Repeat = reps})
+            ' The Else branch never runs after the final byte, so a run of more than 3 bytes
+            ' reaching the end is recorded here.
+            If prevbuff = fil(c) And reps < (128 + 2) And reps > 3 And c = fil.Count - 1 Then repeatPattern.Add(New RepeatElem With {.Byt = prevbuff, .index = last_c_reps, .Repeat = reps})
 
         Next
 

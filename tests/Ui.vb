@@ -26,12 +26,15 @@ Public Module Ui
         IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
         Environment.CurrentDirectory = work
         Dim t As New Thread(Sub()
+                                Dim watcher = Watch()
                                 Try
                                     Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ru-RU")
-                                    body()
+                                    Unexpected = Nothing
+                                    Act(body)
                                 Catch ex As Exception
                                     failure = ex
                                 Finally
+                                    watcher.Dispose()
                                     For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
                                         f.Dispose()
                                     Next
@@ -61,6 +64,14 @@ Public Module Ui
         GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {New KeyEventArgs(key)})
     End Sub
 
+    ''' <summary>
+    ''' The click of a button that the designer keeps hidden and disabled (PerformClick ignores
+    ''' such a button): raises its Click event, which runs the handler wired to it.
+    ''' </summary>
+    Public Function ClickHidden(button As Button, ParamArray answers() As String) As List(Of String)
+        Return Act(Sub() GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(button, {EventArgs.Empty}), answers)
+    End Function
+
     Public Function Click(button As Button, ParamArray answers() As String) As List(Of String)
         Return Act(Sub() button.PerformClick(), answers)
     End Function
@@ -73,38 +84,68 @@ Public Module Ui
     Public Function Act(action As Action, ParamArray answers() As String) As List(Of String)
         Said = New List(Of String)
         Pending = New Queue(Of String)(answers)
-        Dim unexpected As String = Nothing
-        Dim tm As New Windows.Forms.Timer With {.Interval = 50}
         ' Dialogs closed earlier may still stand in OpenForms for a while: they are not answered.
-        Dim answered As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form))
-        ' A dialog is answered after the tick returns (BeginInvoke), so that the timer ticks
-        ' again for a message box that the answer itself opens.
+        Answered = New HashSet(Of Form)(Application.OpenForms.Cast(Of Form))
+        action()
+        If Unexpected IsNot Nothing Then Throw New Exception("Unanswered dialog: " & Unexpected & " after " & String.Join(" | ", Said).Replace(vbCrLf, " "))
+        If Pending.Count > 0 Then Throw New Exception(Pending.Count & " answers left unused; said: " & String.Join(" | ", Said))
+        Return Said
+    End Function
+
+    Private Unexpected As String
+    Private Answered As New HashSet(Of Form)
+
+    ''' <summary>
+    ''' Mono's file dialog makes thumbnails of the pictures in its folder on a thread that holds a
+    ''' lock while it waits for the UI thread; closing the dialog then waits for that lock, and both
+    ''' wait for ever. So the thumbnails are stopped, and the dialog is answered once the lock is free.
+    ''' </summary>
+    Private Function ThumbnailsBusy(f As Form) As Boolean
+        Const Hidden = BindingFlags.NonPublic Or BindingFlags.Instance
+        Dim view = f.Controls.Cast(Of Control).FirstOrDefault(Function(c) c.GetType.Name = "MWFFileView")
+        If view Is Nothing Then Return False
+        Dim creator = view.GetType.GetField("thumbCreator", Hidden).GetValue(view)
+        If creator Is Nothing Then Return False
+        creator.GetType.GetField("stopped", Hidden).SetValue(creator, True)
+        Dim lock = creator.GetType.GetField("lockobject", Hidden).GetValue(creator)
+        If Not Monitor.TryEnter(lock) Then Return True
+        Monitor.Exit(lock)
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' The timer that answers the dialogs of the UI thread for the whole test. A dialog is answered
+    ''' after the tick returns (BeginInvoke), so that the timer ticks again for a message box that
+    ''' the answer itself opens; one that no answer awaits is closed and fails the test.
+    ''' </summary>
+    Private Function Watch() As Windows.Forms.Timer
+        Dim tm As New Windows.Forms.Timer With {.Interval = 50}
         AddHandler tm.Tick, Sub()
                                 For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-                                    If Not f.Modal OrElse Not f.Visible OrElse answered.Contains(f) Then Continue For
-                                    answered.Add(f)
+                                    If Not f.Modal OrElse Not f.Visible OrElse Answered.Contains(f) Then Continue For
+                                    If ThumbnailsBusy(f) Then Continue For
+                                    Answered.Add(f)
                                     Dim answer As String = If(Pending.Count > 0, Pending.Dequeue(), Nothing)
-                                    If answer Is Nothing Then unexpected = DescribeDialog(f)
+                                    If answer Is Nothing Then Unexpected = DescribeDialog(f)
                                     f.BeginInvoke(Sub()
                                                       Try
+                                                          If ThumbnailsBusy(f) Then
+                                                              Answered.Remove(f)
+                                                              Pending = New Queue(Of String)({answer}.Concat(Pending))
+                                                              Return
+                                                          End If
                                                           AnswerDialog(f, answer)
+                                                          ' A file dialog that refused the name (its message box answered) is still up.
+                                                          If f.Visible AndAlso Not f.IsDisposed Then Answered.Remove(f)
                                                       Catch ex As Exception
-                                                          unexpected = ex.ToString
+                                                          Unexpected = ex.ToString
                                                       End Try
                                                   End Sub)
                                     Exit For
                                 Next
                             End Sub
         tm.Start()
-        Try
-            action()
-        Finally
-            tm.Stop()
-            tm.Dispose()
-        End Try
-        If unexpected IsNot Nothing Then Throw New Exception("Unanswered dialog: " & unexpected & " after " & String.Join(" | ", Said).Replace(vbCrLf, " "))
-        If Pending.Count > 0 Then Throw New Exception(Pending.Count & " answers left unused; said: " & String.Join(" | ", Said))
-        Return Said
+        Return tm
     End Function
 
     Private Function DescribeDialog(f As Form) As String
