@@ -16,7 +16,14 @@ Partial Public Class Form1
         My.Computer.FileSystem.WriteAllBytes(SaveFileDialog1.FileName, unrleBytes, False)
     End Sub
     Private Sub RLEdecode_Click(sender As Object, e As EventArgs) Handles RLEdecode.Click
-
+        Dim rle As New rleTools
+        Dim filebytes As Byte() = My.Computer.FileSystem.ReadAllBytes(unRLEfile.Text)
+        ' Packed as a type-1 entry with the ID from "ID in packet", as the packs hold it.
+        Dim rleBytes = rle.decodeRLEnew(filebytes, New rleFile With {.Type = 1, .ID = encodeID.Text}).ToArray
+        If SaveFileDialog1.ShowDialog <> DialogResult.OK Then
+            Return
+        End If
+        My.Computer.FileSystem.WriteAllBytes(SaveFileDialog1.FileName, rleBytes, False)
     End Sub
 
     Public Function Read32bitNum(ByRef f As Byte(), bytenum As Integer)

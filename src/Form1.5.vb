@@ -249,6 +249,7 @@ Partial Public Class Form1
     Private Sub makeTreeTest_Click(sender As Object, e As EventArgs) Handles makeTreeTest.Click
         Dim rlf As New rleTools
         Dim file1 = My.Computer.FileSystem.ReadAllBytes("D:\Games\PSX\Persona.2.Innocent.Sin\Export\UnRLE\0181_ALL_SCENERY\1112").ToList
+        rlf.MakeDictTree(file1, New List(Of DictElem), New List(Of RepeatElem))
     End Sub
 
     Private Sub OffsetEditorBtn_Click(sender As Object, e As EventArgs) Handles OffsetEditorBtn.Click
