@@ -59,7 +59,7 @@ Partial Public Class Form1
         Dim rletool As New rleTools
         For fileNum As Integer = 181 To 577
             Dim objArray = file.getCDfile(filnam, files1(fileNum).Sector, files1(fileNum).Sizw)
-            Dim NEED_FILE As Integer = files_eng_txt.FindIndex(Function(x) x.Contains(fileNum.ToString("D3")))
+            Dim NEED_FILE As Integer = files_eng_txt.FindIndex(Function(x) IO.Path.GetFileName(x).Contains(fileNum.ToString("D3")))
             If NEED_FILE = -1 Then
                 My.Computer.FileSystem.WriteAllBytes(folder & fileNum.ToString("D4") & "_orig.bin", objArray.ToArray, False)
             Else
@@ -133,9 +133,9 @@ Partial Public Class Form1
         For i As Integer = 181 To 577
             Debug.WriteLine("Working On......" & i.ToString("D4"))
 
-            ' The first path containing the four-digit number wins. Numbers with no match keep
+            ' The first file name containing the four-digit number wins. Numbers with no match keep
             ' their old sector and size.
-            Dim NEED_FILE_NUM As Integer = files_eng_bin.FindIndex(Function(x) x.Contains(i.ToString("D4")))
+            Dim NEED_FILE_NUM As Integer = files_eng_bin.FindIndex(Function(x) IO.Path.GetFileName(x).Contains(i.ToString("D4")))
 
             If NEED_FILE_NUM = -1 Then
                 Debug.WriteLine("NOT FOUND")
@@ -178,7 +178,7 @@ Partial Public Class Form1
         Dim rletool As New rleTools
         For fileNum As Integer = 1112 To 1117
             Dim objArray = file.getCDfile(filnam, files1(fileNum).Sector, files1(fileNum).Sizw)
-            Dim NEED_FILE As Integer = files_eng_txt.FindIndex(Function(x) x.Contains(fileNum.ToString("D4")))
+            Dim NEED_FILE As Integer = files_eng_txt.FindIndex(Function(x) IO.Path.GetFileName(x).Contains(fileNum.ToString("D4")))
             If NEED_FILE = -1 Then
                 My.Computer.FileSystem.WriteAllBytes(folder & fileNum.ToString("D4") & "_orig.bin", objArray.ToArray, False)
             Else

@@ -73,6 +73,9 @@ Partial Public Class Form1
 #End Region
 #Region "TXT TOOLS"
     Private Sub ExportBtn_Click(sender As Object, e As EventArgs) Handles ExportBtn.Click
+        Dim txtB As New ScriptTools
+        ' Without the check box no English file is read: ExportTextFile skips a name that is not there.
+        txtB.ExportTextFile(InputJfile.Text, If(UseEnglish.Checked, InputEfile.Text, ""))
     End Sub
     Private Sub ImportTXT_Click(sender As Object, e As EventArgs) Handles ImportTXT.Click
         ' The counters start at zero and are handed to every file's import. The message reports

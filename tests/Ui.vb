@@ -65,7 +65,7 @@ Public Module Ui
     End Sub
 
     ''' <summary>
-    ''' The click of a button that the designer keeps hidden and disabled (PerformClick ignores
+    ''' The click of a button that the designer keeps disabled, or hidden (PerformClick ignores
     ''' such a button): raises its Click event, which runs the handler wired to it.
     ''' </summary>
     Public Function ClickHidden(button As Button, ParamArray answers() As String) As List(Of String)
