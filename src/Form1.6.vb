@@ -97,7 +97,8 @@ Partial Public Class Form1
         CDGrid.Rows.Clear()
         Dim files2 As New List(Of fileInfo)
         Dim datasize As Integer = &H800
-        If IsNothing(files1) Then ReadCDFileTable.PerformClick()
+        ' The handler itself: PerformClick does nothing for a button on a tab that is not shown.
+        If IsNothing(files1) Then ReadCDFileTable_Click(ReadCDFileTable, EventArgs.Empty)
         For Each f As fileInfo In files1
             files2.Add(f)
         Next
