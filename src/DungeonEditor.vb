@@ -118,7 +118,8 @@ Public Class DungeonEditor
     End Sub
 
     Private Sub DataGridView1_CurrentCellChanged(sender As Object, e As EventArgs) Handles DataGridView1.CurrentCellChanged
-        If IsNothing(DataGridView1.CurrentCell) Then Exit Sub
+        ' Under Mono a new row becomes the current one before its values are set.
+        If IsNothing(DataGridView1.CurrentCell) OrElse IsNothing(DataGridView1.CurrentCell.Value) Then Exit Sub
 
         Dim strLen As Integer = DataGridView1.CurrentCell.Value.ToString.Length
         AreaCount.Text = strLen
