@@ -52,6 +52,11 @@ Public Module Fixtures
         Return f
     End Function
 
+    ''' <summary>The program's hard-coded export folder: Working DIR's default less its last folder.</summary>
+    Public Function ExportDir(f As renbeRel.Form1) As String
+        Return f.WorkDir.Text.Replace("UnRLE\", "")
+    End Function
+
     Public Function Pixel(f As renbeRel.Form1, x As Integer, y As Integer) As Color
         Dim c = CType(f.PictureBox1.Image, Bitmap).GetPixel(x * 2, y * 2)
         Return Color.FromArgb(c.A, c.R, c.G, c.B)

@@ -96,7 +96,7 @@ Public Class RleFontTests
                    ' The viewer's font lies in the folder above Working DIR's default.
                    Dim font(32 * 4 - 1) As Byte
                    font(32 + 0) = &H80 : font(32 + 1) = &H1 : font(32 + 2 * 3) = &H40
-                   File.WriteAllBytes(f.WorkDir.Text.Replace("UnRLE\", "") & "WatchMyFont.bin.bak", font)
+                   File.WriteAllBytes(ExportDir(f) & "WatchMyFont.bin.bak", font)
                    f.TextBox5.Text = "010"
                    f.TextBox5.Text = "0100"
                    Dim drawn = CType(f.PictureBox1.Image, Bitmap)

@@ -111,11 +111,6 @@ Public Class ScriptTests
                End Sub)
     End Sub
 
-    ''' <summary>The program's hard-coded export folder: Working DIR's default less its last folder.</summary>
-    Private Shared Function ExportDir(f As renbeRel.Form1) As String
-        Return f.WorkDir.Text.Replace("UnRLE\", "")
-    End Function
-
     Private Shared Function Header(tableEnd As Integer) As Byte()
         Return {9, 9, 9, 9, 8, 0, CByte(tableEnd), 0}
     End Function

@@ -53,7 +53,7 @@ Public Class TitlesSortTests
                    Ui.Click(f.TitlesLoad)
                    Dim rows = Grid(f)
                    Ui.Click(f.SaveTit)
-                   Dim saved = f.WorkDir.Text.Replace("UnRLE\", "") & "1126_TITLES\Titles.txt"
+                   Dim saved = ExportDir(f) & "1126_TITLES\Titles.txt"
                    Assert.Equal(String.Join(vbCrLf, rows) & vbCrLf, File.ReadAllText(saved))
                    File.WriteAllText(saved, "One" & vbCrLf & "Two")
                    Ui.Click(f.LoadTitles)

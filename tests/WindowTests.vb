@@ -1,28 +1,32 @@
 Public Class WindowTests
-    ''' <summary>The program's hard-coded export folder: Working DIR's default less its last folder.</summary>
-    Private Shared Function ExportDir(f As renbeRel.Form1) As String
-        Return f.WorkDir.Text.Replace("UnRLE\", "")
-    End Function
-
     Private Shared Function Open(Of T As Form)(button As Button) As T
         Ui.Click(button)
         Return Application.OpenForms.OfType(Of T).Single
+    End Function
+
+    ''' <summary>
+    ''' The script viewer's files: its 12x12 font, where glyph H has the first pixel of its first row,
+    ''' and in its folder two scripts: a1 of two windows (yellow H; Hello, then Bye on a second page)
+    ''' and b2 of one. Returns the folder.
+    ''' </summary>
+    Private Shared Function ViewerFiles(f As renbeRel.Form1) As String
+        Dim font(1152 + 18 * 256) As Byte
+        font(1152 + 18 * &H48) = 1
+        File.WriteAllBytes(ExportDir(f) & "0059_00_0_0_U", font)
+        Dim folder = f.WorkDir.Text & "0181_ALL_SCENERY\Processing"
+        Directory.CreateDirectory(folder)
+        Dim first = New Byte() {&H1D, &H12, 11, 0, &H48, 0}.Concat(EndOfDialog).ToArray
+        Dim second = Packed("Hello").Concat({6, &H11, 2, &H11}).Concat(Packed("Bye")).Concat(EndOfDialog).ToArray
+        File.WriteAllBytes(folder & "/a1.TRNSL", Resource(first.Concat(second).ToArray, 0, first.Length))
+        File.WriteAllBytes(folder & "/b2.TRNSL", Resource(Packed("Other").Concat(EndOfDialog).ToArray, 0))
+        Return folder
     End Function
 
     <Fact>
     Public Sub ScriptViewerDrawsTheWindowsOfEachTranslatedScript()
         Ui.Run(Sub()
                    Dim f = Ui.Main()
-                   ' The viewer's 12x12 font: glyph H has the first pixel of its first row.
-                   Dim font(1152 + 18 * 256) As Byte
-                   font(1152 + 18 * &H48) = 1
-                   File.WriteAllBytes(ExportDir(f) & "0059_00_0_0_U", font)
-                   Dim folder = f.WorkDir.Text & "0181_ALL_SCENERY\Processing"
-                   Directory.CreateDirectory(folder)
-                   Dim first = New Byte() {&H1D, &H12, 11, 0, &H48, 0}.Concat(EndOfDialog).ToArray
-                   Dim second = Packed("Hello").Concat({6, &H11, 2, &H11}).Concat(Packed("Bye")).Concat(EndOfDialog).ToArray
-                   File.WriteAllBytes(folder & "/a1.TRNSL", Resource(first.Concat(second).ToArray, 0, first.Length))
-                   File.WriteAllBytes(folder & "/b2.TRNSL", Resource(Packed("Other").Concat(EndOfDialog).ToArray, 0))
+                   ViewerFiles(f)
                    f.TabControl1.SelectedTab = f.TabPage6
                    Dim v = Open(Of renbeRel.ScriptCheck)(f.ScriptView)
                    Assert.Equal("f:  1 / 2", v.CurFileText.Text)
@@ -62,16 +66,15 @@ Public Class WindowTests
     Public Sub ScriptViewerOpensTheScriptInTheEditor()
         Ui.Run(Sub()
                    Dim f = Ui.Main()
-                   File.WriteAllBytes(ExportDir(f) & "0059_00_0_0_U", New Byte(1152 + 18 * 256) {})
-                   Dim folder = f.WorkDir.Text & "0181_ALL_SCENERY\Processing"
-                   Directory.CreateDirectory(folder)
-                   File.WriteAllBytes(folder & "/a1.TRNSL", Resource(Packed("Hello").Concat(EndOfDialog).ToArray, 0))
+                   Dim folder = ViewerFiles(f)
                    ' The editor's stand-in, where the program looks for the editor.
                    Dim editor = "C:\Program Files (x86)\Notepad++\Notepad++.exe"
                    File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "editor.sh"), editor)
                    Process.Start("chmod", "+x """ & editor & """").WaitForExit()
                    f.TabControl1.SelectedTab = f.TabPage6
                    Dim v = Open(Of renbeRel.ScriptCheck)(f.ScriptView)
+                   v.IDsrch.Text = "a1"
+                   Ui.Click(v.srch)
                    Ui.Click(v.Editor)
                    Dim waited = 0
                    Do Until File.Exists("editor-opened.txt") OrElse waited > 100
