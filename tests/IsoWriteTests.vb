@@ -170,8 +170,7 @@ Public Class IsoWriteTests
                    File.WriteAllBytes("0005_05_2_8.png", Png.Indexed(4, {Black, Red, Green, Blue, White, Red}, pixels, 0, 3))
                    f.Imp8bit.Checked = True
                    Ui.Click(f.PNGimport, Path.GetFullPath("0005_05_2_8.png"), "OK")
-                   f.CDFileList.SelectedIndex = -1
-                   f.CDFileList.SelectedIndex = 5
+                   Reselect(f, 5)
                    Assert.StartsWith("2:8 : IMAGE, x0y0w2h2 : RLE2", f.SelBinFiles.Items(5))
                    f.SelBinFiles.SelectedIndex = 5
                    Assert.Equal({Blue, White, Green, Red}, Enumerable.Range(0, 4).Select(Function(x) Pixel(f, x, 0)).ToArray)
@@ -184,8 +183,7 @@ Public Class IsoWriteTests
                    End Using
                    f.imp16bit.Checked = True
                    Ui.Click(f.PNGimport, Path.GetFullPath("0005_07_2_10.png"), "OK")
-                   f.CDFileList.SelectedIndex = -1
-                   f.CDFileList.SelectedIndex = 5
+                   Reselect(f, 5)
                    Assert.Equal(Image(0, 10, 0, 0, 2, 2, Clut(Red, Green, Blue, Color.FromArgb(8, 16, 24))), f.binFile(7).Bytes)
                End Sub)
     End Sub
@@ -203,8 +201,7 @@ Public Class IsoWriteTests
                    File.WriteAllBytes("1123_00_0_5.png", Png.Indexed(8, {Black, Red, Green, Blue}, {1, 1, 1, 1, 2, 2, 2, 2, 3, 3, 3, 3, 0, 0, 0, 0}, 1, 4))
                    File.WriteAllBytes("1123_01_0_6.png", Png.Indexed(8, {Black, Red, Green, Blue}, {0, 1, 2, 3, 0, 1, 2, 3, 3, 2, 1, 0, 3, 2, 1, 0}, 0, 2))
                    Ui.Click(f.PNGimport, """" & Path.GetFullPath("1123_00_0_5.png") & """ """ & Path.GetFullPath("1123_01_0_6.png") & """", "OK")
-                   f.CDFileList.SelectedIndex = -1
-                   f.CDFileList.SelectedIndex = 1123
+                   Reselect(f, 1123)
                    Assert.Equal(Image(0, 5, 0, 0, 2, 2, {&H11, &H11, &H22, &H22, &H33, &H33, 0, 0}), f.binFile(0).Bytes)
                    Assert.Equal(Image(0, 6, 0, 0, 2, 2, {&H10, &H32, &H10, &H32, &H23, &H1, &H23, &H1}), f.binFile(1).Bytes)
                    ' The table of 1119 at &HDBDC: the second picture at offset 24 of sector 0, 24 bytes less 8.
