@@ -325,14 +325,14 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ConvertContact_Click(sender As Object, e As EventArgs) Handles ExportContact.Click
-        Dim USAfiles As List(Of String) = IO.Directory.GetFiles("D:\Games\PSX\Persona.2.Innocent.Sin\Export\1075_Battle_Contacts", "*_J").ToList
-        Dim RUSfiles As List(Of String) = IO.Directory.GetFiles("D:\Games\PSX\Persona.2.Innocent.Sin\Export\1075_Battle_Contacts", "*_E*").ToList
+        Dim USAfiles As List(Of String) = IO.Directory.GetFiles("D:\Games\PSX\Persona.2.Innocent.Sin\Export\1075_Battle_Contacts", "*_J").OrderBy(Function(x) x).ToList
+        Dim RUSfiles As List(Of String) = IO.Directory.GetFiles("D:\Games\PSX\Persona.2.Innocent.Sin\Export\1075_Battle_Contacts", "*_E*").OrderBy(Function(x) x).ToList
         Dim folder As String = "D:\Games\PSX\Persona.2.Innocent.Sin\Export\1075_Battle_Contacts\Processing\Back\"
         Dim script As New ScriptTools
         Dim counter = 0
         For Each file In USAfiles
-            ' Files are paired by their position in the two directory listings, so both listings
-            ' need the same count and order.
+            ' Files are paired by their position in the two name-ordered listings, so both listings
+            ' need the same count.
             Dim out As String = script.MakeExportFile(My.Computer.FileSystem.ReadAllBytes(file), My.Computer.FileSystem.ReadAllBytes(RUSfiles(USAfiles.IndexOf(file))), counter)
             Dim filename As String = folder & System.IO.Path.GetFileName(file) & "_exp.txt"
             My.Computer.FileSystem.WriteAllText(filename, out, False, System.Text.Encoding.GetEncoding(1251))
@@ -342,8 +342,8 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Summon_Export_Click(sender As Object, e As EventArgs) Handles Summon_Export.Click
-        Dim USAfiles As List(Of String) = IO.Directory.GetFiles("D:\Games\PSX\Persona.2.Innocent.Sin\Export\0077_Summon_Text", "*_U").ToList
-        Dim RUSfiles As List(Of String) = IO.Directory.GetFiles("D:\Games\PSX\Persona.2.Innocent.Sin\Export\0077_Summon_Text", "*_E*").ToList
+        Dim USAfiles As List(Of String) = IO.Directory.GetFiles("D:\Games\PSX\Persona.2.Innocent.Sin\Export\0077_Summon_Text", "*_U").OrderBy(Function(x) x).ToList
+        Dim RUSfiles As List(Of String) = IO.Directory.GetFiles("D:\Games\PSX\Persona.2.Innocent.Sin\Export\0077_Summon_Text", "*_E*").OrderBy(Function(x) x).ToList
         Dim folder As String = "D:\Games\PSX\Persona.2.Innocent.Sin\Export\0077_Summon_Text\Processing\Back\"
         Dim script As New ScriptTools
         Dim counter = 0

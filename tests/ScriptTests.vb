@@ -122,13 +122,20 @@ Public Class ScriptTests
                    f.TabControl1.SelectedTab = f.TabPage6
                    Dim folder = ExportDir(f) & "1075_Battle_Contacts"
                    Directory.CreateDirectory(folder)
-                   ' Two Japanese entries (words, 03 11 ends one), their English (bytes, 03 ends one).
-                   File.WriteAllBytes(Path.Combine(folder, "0001_J"), Header(12).Concat({0, 0, 10, 0, &H41, 0, &H42, 0, 1, &H11, &H43, 0, 3, &H11, &H44, 0, 3, &H11}).ToArray)
-                   File.WriteAllBytes(Path.Combine(folder, "0001_E"), Header(12).Concat({0, 0, 8, 0}).Concat(System.Text.Encoding.ASCII.GetBytes("Hello" & Chr(1) & "X" & Chr(3) & "Bye" & Chr(3))).ToArray)
-                   Assert.Equal({"Converted 2 dialogs!"}, Ui.Click(f.ExportContact, "OK").ToArray)
+                   ' Four pairs: two Japanese entries (words, 03 11 ends one), their English (bytes, 03 ends one),
+                   ' each pair's English its own. Written out of name order, the _J in another order than the _E.
+                   For Each n In {3, 1, 4, 2}
+                       File.WriteAllBytes(Path.Combine(folder, "000" & n & "_J"), Header(12).Concat({0, 0, 10, 0, &H41, 0, &H42, 0, 1, &H11, &H43, 0, 3, &H11, &H44, 0, 3, &H11}).ToArray)
+                   Next
+                   For Each n In {2, 4, 1, 3}
+                       File.WriteAllBytes(Path.Combine(folder, "000" & n & "_E"), Header(12).Concat({0, 0, 8, 0}).Concat(System.Text.Encoding.ASCII.GetBytes("Hello" & Chr(1) & n & Chr(3) & "Bye" & n & Chr(3))).ToArray)
+                   Next
+                   Assert.Equal({"Converted 8 dialogs!"}, Ui.Click(f.ExportContact, "OK").ToArray)
                    Dim separator = New String("\"c, 51)
-                   Dim exported = File.ReadAllText(folder & "\Processing\Back\0001_J_exp.txt", Cp1251)
-                   Assert.Equal(Lines("9,9,9,9,8,0,12,0,0,0,10,0", separator, "\\Hello", "\\X", "[0]", "AB", "C[311]", separator, "\\Bye", "[1]", "D[311]", ""), exported)
+                   For n = 1 To 4
+                       Dim exported = File.ReadAllText(folder & "\Processing\Back\000" & n & "_J_exp.txt", Cp1251)
+                       Assert.Equal(Lines("9,9,9,9,8,0,12,0,0,0,10,0", separator, "\\Hello", "\\" & n, "[0]", "AB", "C[311]", separator, "\\Bye" & n, "[1]", "D[311]", ""), exported)
+                   Next
 
                    ' Translated: both entries the same text, stored once; pointers into the dialogs.
                    File.WriteAllText("0001_tr.txt", Lines("9,9,9,9,8,0,12,0,0,0,10,0", separator, "\\Hello", "[0]", "Hi there[311]", separator, "\\Bye", "[1]", "Hi there[311]", ""), Cp1251)
@@ -154,11 +161,18 @@ Public Class ScriptTests
                    f.TabControl1.SelectedTab = f.TabPage6
                    Dim folder = ExportDir(f) & "0077_Summon_Text"
                    Directory.CreateDirectory(folder)
-                   File.WriteAllBytes(Path.Combine(folder, "0003_U"), {&H41, 0, &H42, 0, 1, &H11, &H43, 0, 6, &H11, 2, &H11, 3, &H11})
-                   File.WriteAllBytes(Path.Combine(folder, "0003_E"), System.Text.Encoding.ASCII.GetBytes("Hello" & Chr(3)))
-                   Assert.Equal({"Converted 1 dialogs!"}, Ui.Click(f.Summon_Export, "OK").ToArray)
-                   Dim exported = File.ReadAllText(folder & "\Processing\Back\0003_U_exp.txt", Cp1251)
-                   Assert.Equal(Lines(New String("\"c, 51), "\\Hello", "[0]", "AB", "C[0611][0211][311]", ""), exported)
+                   ' Four pairs, each with its own English, written out of name order, the _U in another order than the _E.
+                   For Each n In {3, 1, 4, 2}
+                       File.WriteAllBytes(Path.Combine(folder, "000" & n & "_U"), {&H41, 0, &H42, 0, 1, &H11, &H43, 0, 6, &H11, 2, &H11, 3, &H11})
+                   Next
+                   For Each n In {2, 4, 1, 3}
+                       File.WriteAllBytes(Path.Combine(folder, "000" & n & "_E"), System.Text.Encoding.ASCII.GetBytes("Hello" & n & Chr(3)))
+                   Next
+                   Assert.Equal({"Converted 4 dialogs!"}, Ui.Click(f.Summon_Export, "OK").ToArray)
+                   For n = 1 To 4
+                       Dim exported = File.ReadAllText(folder & "\Processing\Back\000" & n & "_U_exp.txt", Cp1251)
+                       Assert.Equal(Lines(New String("\"c, 51), "\\Hello" & n, "[0]", "AB", "C[0611][0211][311]", ""), exported)
+                   Next
 
                    Dim processing = folder & "\Processing\"
                    Directory.CreateDirectory(processing)
