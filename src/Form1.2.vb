@@ -72,6 +72,7 @@ Partial Public Class Form1
                 Dim file_bytes = My.Computer.FileSystem.ReadAllBytes(files_eng_txt(NEED_FILE))
                 ' The replacement goes back into binFile so the packing loop below picks it up.
                 binFile(8).Bytes = rletool.decodeRLEnew(file_bytes, rleF).ToArray
+                binFile(8).BytesAfter = 0
 
                 Dim last_eng_sectorindex As Integer = 0
                 Dim packedfile As New List(Of Byte)

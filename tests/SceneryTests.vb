@@ -1,7 +1,10 @@
 Public Class SceneryTests
-    ''' <summary>A scenery pack: eight data entries, then (entry 8) the RLE text that unpacks to "ABCABCABC".</summary>
-    Private Shared Function SceneryPack() As Byte()
-        Return Pack(Enumerable.Range(0, 8).Select(Function(i) Entry(1, 0, CShort(i), {CByte(i), 1, 2, 3})).Concat({Entry(1, 2, 8, {2, 65, 66, 67, 131, 2}, 9)}).ToArray)
+    ''' <summary>
+    ''' A scenery pack: eight data entries, then (entry 8, 18 bytes) the RLE text that unpacks to
+    ''' "ABCABCABC", then the entries given.
+    ''' </summary>
+    Private Shared Function SceneryPack(ParamArray after As Byte()()) As Byte()
+        Return Pack(Enumerable.Range(0, 8).Select(Function(i) Entry(1, 0, CShort(i), {CByte(i), 1, 2, 3})).Concat({Entry(1, 2, 8, {2, 65, 66, 67, 131, 2}, 9)}).Concat(after).ToArray)
     End Function
 
     ''' <summary>The main window with the scenery packs in CD files 181-577 and 1112-1117 of the user image, its table read.</summary>
@@ -42,6 +45,9 @@ Public Class SceneryTests
     Public Sub MakePacksWithNewSceneryAndMassImportThem()
         Ui.Run(Sub()
                    Dim f = MainWithScenery()
+                   ' File 200 has an entry after the text: the new text is followed by its own padding only.
+                   Dim entry9 = Entry(1, 0, 9, {9, 9, 9, 9})
+                   Disc.Write(f.UserPath.Text, 1000 + 64 * 200, SceneryPack(entry9))
                    Dim folder = f.WorkDir.Text & "0181_ALL_SCENERY\"
                    Directory.CreateDirectory(folder & "Processing")
                    File.WriteAllText(folder & "Processing/0200_08_0_8_U.txt.TRNSL", "NEW SCENERY TEXT")
@@ -52,6 +58,8 @@ Public Class SceneryTests
                    Dim pack = File.ReadAllBytes(raw & "0200_rus.bin")
                    Assert.Equal(SceneryPack().Take(96), pack.Take(96))
                    Assert.Equal("NEW SCENERY TEXT", System.Text.Encoding.ASCII.GetString(Unpacked(pack.Skip(96).ToArray)))
+                   Dim textSize = BitConverter.ToInt32(pack, 96 + 4)
+                   Assert.Equal(entry9, pack.Skip(96 + ((textSize + 3) \ 4) * 4).Take(entry9.Length))
 
                    ' Laid out one after another from file 181's sector; the pack of 200 with them.
                    ' Under Mono the packs' backslash names are files beside that folder: into it they go.
