@@ -274,8 +274,9 @@ Partial Public Class Form1
 
             binFile(binFileindex).Bytes = WavTOrle.ToArray
 
-            ' Drops the old trailing gap so it is not appended after the new bytes.
-            binFile(binFileindex).BytesAfter = 0
+            ' Replaces the old trailing gap with the padding the new bytes need to end on 4 bytes
+            ' (0 for the branches above that pad already).
+            binFile(binFileindex).BytesAfter = (4 - WavTOrle.Count Mod 4) Mod 4
 
         Next
 

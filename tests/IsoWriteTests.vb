@@ -73,13 +73,14 @@ Public Class IsoWriteTests
                    Reselect(f, 5)
                    Assert.StartsWith("0:4 : DATA : RLE, Sz: 19 unp:6 Gap: ", f.SelBinFiles.Items(1))
                    Assert.Equal(New Byte() {9, 8, 7, 6, 5, 4}, New renbeRel.rleTools().Unrle(f.binFile(1).Bytes).ToArray)
-                   ' RAW Import takes the file as it is; IgnoreSectorGaps packs the entries tight.
+                   ' RAW Import takes the file as it is, padded to 4 after it; IgnoreSectorGaps packs the entries tight.
                    f.notEncodeTorle.Checked = True
                    f.IgnoreGaps.Checked = True
-                   File.WriteAllBytes("0005_01_1_0", Entry(1, 0, 44, {1, 2, 3, 4}))
+                   File.WriteAllBytes("0005_01_1_0", Entry(1, 0, 44, {1, 2, 3, 4, 5}))
                    Assert.Equal({"Imported 1 files in 5 - 2048 bytes"}, Ui.Click(f.importToBin, Path.GetFullPath("0005_01_1_0"), "OK").ToArray)
                    Reselect(f, 5)
-                   Assert.Equal("0:44 : DATA : None, Sz: 12 Gap: 0", f.SelBinFiles.Items(1))
+                   Assert.Equal(9, f.SelBinFiles.Items.Count)
+                   Assert.Equal("0:44 : DATA : None, Sz: 13 Gap: 0", f.SelBinFiles.Items(1))
                    Assert.Equal("0:5 : IMAGE, x0y0w2h2 : None, Sz: 24 Gap: 0", f.SelBinFiles.Items(2))
                    Assert.Equal(Tuple.Create(1320, 2048), Disc.Table(f.UserPath.Text)(5))
                End Sub)
