@@ -141,7 +141,7 @@ Public Class FontTools
             F8.Add(ia)
         Next
 
-        For i As Integer = 0 To byt.Count - 3
+        For i As Integer = 0 To byt.Count - 3 Step 2
             If byt(i) = 1 And byt(i + 1) = 17 Then
                 byt(i) = &H2E
                 byt(i + 1) = &H0

@@ -94,8 +94,9 @@ Public Class RleFontTests
                    Dim f = Ui.Main()
                    f.TabControl1.SelectedTab = f.TabPage3
                    ' The viewer's font lies in the folder above Working DIR's default.
-                   Dim font(32 * 4 - 1) As Byte
+                   Dim font(32 * &H600 - 1) As Byte
                    font(32 + 0) = &H80 : font(32 + 1) = &H1 : font(32 + 2 * 3) = &H40
+                   font(32 * &H123) = &H80 : font(32 * &H511) = &H40
                    File.WriteAllBytes(ExportDir(f) & "WatchMyFont.bin.bak", font)
                    f.TextBox5.Text = "010"
                    f.TextBox5.Text = "0100"
@@ -109,6 +110,11 @@ Public Class RleFontTests
                    drawn = CType(f.PictureBox1.Image, Bitmap)
                    Assert.Equal(0, drawn.GetPixel(10, 10).A)
                    Assert.Equal(Color.Black.ToArgb, drawn.GetPixel(22, 10).ToArgb)
+                   ' The bytes 01 11 across two codes are no line break: glyph 0123, then glyph 0511.
+                   f.TextBox5.Text = "23011105"
+                   drawn = CType(f.PictureBox1.Image, Bitmap)
+                   Assert.Equal(Color.Black.ToArgb, drawn.GetPixel(10, 10).ToArgb)
+                   Assert.Equal(Color.Black.ToArgb, drawn.GetPixel(23, 10).ToArgb)
                End Sub)
     End Sub
 
