@@ -295,6 +295,7 @@ skipOne:
                 CurFilenum += 1
                 InitFile(CurFilenum)
                 UpdateCurFileDial()
+                Exit Sub
             End If
         Else
             CurDial += 1

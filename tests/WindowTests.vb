@@ -6,8 +6,8 @@ Public Class WindowTests
 
     ''' <summary>
     ''' The script viewer's files: its 12x12 font, where glyph H has the first pixel of its first row,
-    ''' and in its folder two scripts: a1 of two windows (yellow H; Hello, then Bye on a second page)
-    ''' and b2 of one. Returns the folder.
+    ''' and in its folder two scripts, each window of two pages: a1 of two windows (yellow H, then Hi;
+    ''' Hello, then Bye) and b2 of one (Other, then More). Returns the folder.
     ''' </summary>
     Private Shared Function ViewerFiles(f As renbeRel.Form1) As String
         Dim font(1152 + 18 * 256) As Byte
@@ -15,10 +15,11 @@ Public Class WindowTests
         File.WriteAllBytes(ExportDir(f) & "0059_00_0_0_U", font)
         Dim folder = f.WorkDir.Text & "0181_ALL_SCENERY\Processing"
         Directory.CreateDirectory(folder)
-        Dim first = New Byte() {&H1D, &H12, 11, 0, &H48, 0}.Concat(EndOfDialog).ToArray
-        Dim second = Packed("Hello").Concat({6, &H11, 2, &H11}).Concat(Packed("Bye")).Concat(EndOfDialog).ToArray
+        Dim pageBreak = New Byte() {6, &H11, 2, &H11}
+        Dim first = New Byte() {&H1D, &H12, 11, 0}.Concat(Packed("H")).Concat(pageBreak).Concat(Packed("Hi")).Concat(EndOfDialog).ToArray
+        Dim second = Packed("Hello").Concat(pageBreak).Concat(Packed("Bye")).Concat(EndOfDialog).ToArray
         File.WriteAllBytes(folder & "/a1.TRNSL", Resource(first.Concat(second).ToArray, 0, first.Length))
-        File.WriteAllBytes(folder & "/b2.TRNSL", Resource(Packed("Other").Concat(EndOfDialog).ToArray, 0))
+        File.WriteAllBytes(folder & "/b2.TRNSL", Resource(Packed("Other").Concat(pageBreak).Concat(Packed("More")).Concat(EndOfDialog).ToArray, 0))
         Return folder
     End Function
 
@@ -30,6 +31,12 @@ Public Class WindowTests
                    f.TabControl1.SelectedTab = f.TabPage6
                    Dim v = Open(Of renbeRel.ScriptCheck)(f.ScriptView)
                    Assert.Equal("f:  1 / 2", v.CurFileText.Text)
+                   ' ">>" through the first file's windows and pages, then on to the second file's first window, at its first page.
+                   Dim firstIsA = v.CurFileName.Text.EndsWith("a1.TRNSL")
+                   For k = 1 To If(firstIsA, 4, 2)
+                       Ui.Click(v.NxDial)
+                   Next
+                   Assert.Equal({"f:  2 / 2", "w:  1 / " & If(firstIsA, "1", "2"), If(firstIsA, "Other", "H")}, {v.CurFileText.Text, v.CurrentDial.Text, v.DemoText.Text})
                    ' "GO" to the file whose name holds the id.
                    v.IDsrch.Text = "a1"
                    Ui.Click(v.srch)
@@ -39,7 +46,9 @@ Public Class WindowTests
                    Dim surface = CType(v.PictureBox1.Image, Bitmap)
                    Assert.Equal(Color.FromArgb(230, 230, 74).ToArgb, surface.GetPixel(12, 12).ToArgb)
                    Assert.Equal(Color.FromArgb(49, 49, 24).ToArgb, surface.GetPixel(16, 16).ToArgb)
-                   ' The second window continues on a second page.
+                   ' Each window continues on a second page.
+                   Ui.Click(v.NxDial)
+                   Assert.Equal({"w:  1 / 2", "Hi"}, {v.CurrentDial.Text, v.DemoText.Text})
                    Ui.Click(v.NxDial)
                    Assert.Equal({"w:  2 / 2", "Hello"}, {v.CurrentDial.Text, v.DemoText.Text})
                    Ui.PressKey(v, Keys.Add)
