@@ -273,7 +273,7 @@ Public Class pngImage
 
     Public Function ParsePNGgetData(ByRef src As List(Of Byte), ByRef rle As rleFile)
         Dim retDat = New List(Of Byte)
-        If Not src(0) = 137 And Not src(1) = 80 And Not src(2) = 78 Then
+        If Not src(0) = 137 Or Not src(1) = 80 Or Not src(2) = 78 Then
             MsgBox("Это не PNG!!!", MsgBoxStyle.Critical)
             Return retDat
         End If
@@ -388,17 +388,18 @@ Public Class pngImage
                     For x = 0 To Width - 1
                         'we make next value = current + value over previous line
                         Dim cur As Integer = imgData(i + x)
-                        Dim prevYline As Integer = imgData(i + x - Width - 1)
+                        ' The first row has no row above it: its up bytes are zeros.
+                        Dim prevYline As Integer = If(Y = 0, 0, imgData(i + x - Width - 1))
                         imgData(i + x) = (cur + prevYline) And 255
                     Next
                 Case 3
                     Dim cur As Integer = imgData(i)
-                    Dim prevYline As Integer = imgData(i - Width - 1)
+                    Dim prevYline As Integer = If(Y = 0, 0, imgData(i - Width - 1))
                     ' The first byte has no left neighbour, so only half of the up byte is added.
                     imgData(i) = (cur + prevYline \ 2) And 255
                     For x = 1 To Width - 1
                         cur = imgData(i + x)
-                        prevYline = imgData(i + x - Width - 1)
+                        prevYline = If(Y = 0, 0, imgData(i + x - Width - 1))
                         Dim prev As Integer = imgData(i + x - 1)
                         imgData(i + x) = (cur + Math.Floor((prevYline + prev) / 2)) And 255
                     Next
@@ -412,7 +413,7 @@ Public Class pngImage
                     ' The first byte of a Paeth row has no left or up-left neighbour, so its
                     ' predictor is just the up byte b, which sits Width + 1 back because each row
                     ' is 1 filter byte plus Width bytes.
-                    b = imgData(i - Width - 1)
+                    b = If(Y = 0, 0, imgData(i - Width - 1))
                     a = imgData(i) + b
                     imgData(i) = a And 255
                     i += 1
@@ -423,7 +424,7 @@ Public Class pngImage
                         ' In this loop b holds the up-left byte and c the up byte, so pa, pb and
                         ' pc are the Paeth distances for left, up and up-left; the strict < keeps
                         ' the tie order left, then up, then up-left.
-                        c = imgData(i - Width - 1)
+                        c = If(Y = 0, 0, imgData(i - Width - 1))
                         p = c - b
                         Dim pa, pb, pc As Integer
                         pc = a - b

@@ -133,7 +133,8 @@ Public Class FontTools
         x = 10
         y = 10
         Dim F8 As New List(Of List(Of Byte))
-        Dim byr As List(Of Byte) = My.Computer.FileSystem.ReadAllBytes("D:\Games\PSX\Persona.2.Innocent.Sin\Export\WatchMyFont.bin.bak").ToList
+        ' The 16x16 font as convertTo16 writes it.
+        Dim byr As List(Of Byte) = My.Computer.FileSystem.ReadAllBytes(Form1.WorkDir.Text & "/Export/WatchMyFont.bin.bak").ToList
         Dim xl As Integer = byr.Count / 32
         For i As Integer = 0 To byr.Count - 32 Step 32
             Dim ia As New List(Of Byte)

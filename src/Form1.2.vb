@@ -79,9 +79,9 @@ Partial Public Class Form1
                 For Each item As rleFile In binFile
                     ' last_eng_sectorindex starts at 0, so a first entry with SectorID 0 gets no
                     ' leading padding. A change of SectorID pads up to the next 2048-byte boundary
-                    ' before the entry.
+                    ' before the entry, none where the pack already ends on one.
                     If Not item.SectorID = last_eng_sectorindex Then
-                        Dim bytestoadd As Integer = 2048 - packedfile.Count Mod 2048
+                        Dim bytestoadd As Integer = (2048 - packedfile.Count Mod 2048) Mod 2048
                         For i As Integer = 0 To bytestoadd - 1
                             packedfile.Add(0)
                         Next
@@ -145,16 +145,17 @@ Partial Public Class Form1
             Dim file_bytes As Byte() = My.Computer.FileSystem.ReadAllBytes(files_eng_bin(NEED_FILE_NUM))
 
 
-            ' Floating division with CInt is exact only for lengths that are multiples of 2048, as
-            ' the padded _rus.bin packs are. For example, 6144 / 2048 = 3.
-            Dim fileSector = CInt((UBound(file_bytes) + 1) / 2048)
+            ' Whole sectors, rounded up: an _orig.bin keeps its raw size, so 3000 bytes take 2.
+            Dim fileSector = CInt(Math.Ceiling((UBound(file_bytes) + 1) / 2048))
             ' On overflow the loop stops, but files already written stay on the image. The table
             ' below is still saved with the entries updated so far.
             If CurrentSector + fileSector >= NextFolderSector Then
                 MsgBox("!!!OVERLOAD at file " & i)
                 Exit For
             End If
-            file.saveCDfile(filnam, CurrentSector, UBound(file_bytes) + 1, file_bytes)
+            ' Passed in parentheses, as a copy: saveCDfile pads the array it gets to whole sectors,
+            ' and file_bytes keeps the file's own size for the table.
+            file.saveCDfile(filnam, CurrentSector, UBound(file_bytes) + 1, (file_bytes))
             ' These updates are what UpdateFileListTable writes back, so they must follow each
             ' saveCDfile.
             files1(i).Sizw = UBound(file_bytes) + 1
@@ -196,7 +197,7 @@ Partial Public Class Form1
                 Dim pointers As New List(Of Integer)
                 For Each item As rleFile In binFile
                     If Not item.SectorID = last_eng_sectorindex Then
-                        Dim bytestoadd As Integer = 2048 - packedfile.Count Mod 2048
+                        Dim bytestoadd As Integer = (2048 - packedfile.Count Mod 2048) Mod 2048
                         For i As Integer = 0 To bytestoadd - 1
                             packedfile.Add(0)
                         Next
@@ -237,7 +238,7 @@ Partial Public Class Form1
         Dim pointers As New List(Of Integer)
         For Each item As rleFile In binFile
             If Not item.SectorID = last_eng_sectorindex Then
-                Dim bytestoadd As Integer = 2048 - packedfile.Count Mod 2048
+                Dim bytestoadd As Integer = (2048 - packedfile.Count Mod 2048) Mod 2048
                 For i As Integer = 0 To bytestoadd - 1
                     packedfile.Add(0)
                 Next

@@ -212,11 +212,13 @@ ImgMod:
                 imgBytes = rleTool.UnrleNocompr(thisImg.Bytes)
             Case = 1
                 imgBytes = rleTool.Unrle2(thisImg.Bytes)
+            Case Else
+                imgBytes = rleTool.Unrle(thisImg.Bytes)
         End Select
         Dim thisCLUT As rleFile = binFile(SelBinFiles.SelectedIndex + 1)
         ' This must match the palette choice in PngExport, or the preview and export use different
-        ' colours.
-        If LowerCLUT.Checked = True Then thisCLUT = binFile(SelBinFiles.SelectedIndex + 2)
+        ' colours. Without an entry two down, the next one stays the palette.
+        If LowerCLUT.Checked = True And SelBinFiles.SelectedIndex + 2 < binFile.Count Then thisCLUT = binFile(SelBinFiles.SelectedIndex + 2)
 
         If thisCLUT.w = 256 Then
             Imp8bit.Checked = True
@@ -344,12 +346,14 @@ ImgMod:
     End Function
 
     Private Sub PngExport_Click(sender As Object, e As EventArgs) Handles PngExport.Click
+        If SelBinFiles.SelectedIndex = -1 Then Exit Sub
         Dim png As New pngImage
         Dim newPngByte As List(Of Byte)
         If SelBinFiles.SelectedIndex < SelBinFiles.Items.Count - 1 Then
             Dim CLUT = binFile(SelBinFiles.SelectedIndex + 1)
-            ' LowerCLUT takes the palette two entries down instead of the next one.
-            If LowerCLUT.Checked = True Then CLUT = binFile(SelBinFiles.SelectedIndex + 2)
+            ' LowerCLUT takes the palette two entries down instead of the next one, where there is
+            ' one.
+            If LowerCLUT.Checked = True And SelBinFiles.SelectedIndex + 2 < binFile.Count Then CLUT = binFile(SelBinFiles.SelectedIndex + 2)
             newPngByte = png.NewPng(binFile(SelBinFiles.SelectedIndex), CLUT)
         Else
             ' The last entry has no following palette entry, so none is passed.

@@ -162,7 +162,7 @@ Partial Public Class Form1
     End Sub
     ''' <summary>
     ''' Returns the first index where the whole pattern matches, or -1. A pattern longer than the
-    ''' data returns -1. An empty pattern throws on searchBytes(0).
+    ''' data returns -1. An empty pattern throws on searchBytes(0), so the caller passes none.
     ''' </summary>
     Private Function ByteSearch(searchIn As Byte(), searchBytes As Byte()) As Integer
         Dim found As Boolean
@@ -181,8 +181,9 @@ Partial Public Class Form1
         Return -1
     End Function
     Private Sub SearchHexPattern_Click(sender As Object, e As EventArgs) Handles SearchHexPattern.Click
-        ' Hex must come in byte pairs. Every file that contains the pattern gets its own message.
-        If HexPatternBox.Text.Length Mod 2 > 0 Then Exit Sub
+        ' Hex must come in byte pairs, at least one. Every file that contains the pattern gets its
+        ' own message.
+        If HexPatternBox.Text.Length Mod 2 > 0 Or HexPatternBox.Text.Length = 0 Then Exit Sub
         Dim MotionHex As Byte() = System.Runtime.Remoting.Metadata.W3cXsd2001.SoapHexBinary.Parse(HexPatternBox.Text).Value
         Dim rle As New rleTools
         For F As Integer = 0 To binFile.Count - 1
@@ -286,10 +287,10 @@ Partial Public Class Form1
         For Each file1 In binFile
             If Not IgnoreGaps.Checked Then
                 ' A file whose SectorID differs from the previous file's gets zero padding first,
-                ' so it starts on a later 2048-byte sector boundary. For example, at 5000 bytes,
-                ' 1144 zeros bring it to 6144.
+                ' so it starts on a 2048-byte sector boundary. For example, at 5000 bytes, 1144
+                ' zeros bring it to 6144; at 4096 none are needed.
                 If Not file1.SectorID = setid Then
-                    Dim newpad = 2048 - array.Count Mod 2048
+                    Dim newpad = (2048 - array.Count Mod 2048) Mod 2048
                     For i As Integer = 0 To newpad - 1
                         array.Add(0)
                     Next

@@ -119,7 +119,9 @@ Partial Public Class Form1
             fls.Add(it)
         Next
         fls.Sort(Function(x, y) x.Sector.CompareTo(y.Sector))
-        Dim indx = fls.FindIndex(Function(x) x.FileID = CDFileList.SelectedIndex)
+        ' The first other file that starts at or after the target sector. The selected file's own
+        ' sectors may be written over.
+        Dim indx = fls.FindIndex(Function(x) x.Sector >= CInt(importSector.Text) And x.FileID <> CDFileList.SelectedIndex)
 
         ' Target sectors at or beyond 278000 skip the overlap check.
         If Not (importSector.Text < 278000) Then
@@ -129,8 +131,10 @@ Partial Public Class Form1
         Dim execsize As Integer = (finalPack.Count \ 2048)
         If (finalPack.Count Mod 2048 > 0) Then execsize += 1
         Dim currenctsec As Integer = importSector.Text
-        ' The free space is the distance to the next file's start sector.
-        Dim NextSec As Integer = fls(indx + 1).Sector
+        ' The free space is the distance to that file's start sector. With no file after the
+        ' target, nothing is overwritten.
+        If indx = -1 Then Return True
+        Dim NextSec As Integer = fls(indx).Sector
 
 #Disable Warning BC42016
         If execsize + currenctsec > NextSec Then
@@ -327,7 +331,7 @@ Partial Public Class Form1
                 ' sector 0 gets no padding.
                 If bf.SectorID <> cursec Then
 #Disable Warning BC42016
-                    Dim GO1 As Integer = 2048 - imgResult.Count Mod 2048
+                    Dim GO1 As Integer = (2048 - imgResult.Count Mod 2048) Mod 2048
 #Enable Warning BC42016
                     For i = 0 To GO1 - 1
                         imgResult.Add(0)

@@ -22,8 +22,9 @@ Partial Public Class Form1
                 ' Offsets are stored relative to &H3350. The first text byte lands at &H35EC, and
                 ' &H35EC - &H3350 = &H29C.
                 offsetlist.Add(bytelist.Count + &H29C)
+                ' An empty cell (Nothing) is an empty title.
                 Dim Line As String = row.Cells(0).Value
-                For i = 0 To Line.Length - 1
+                For i = 0 To Len(Line) - 1
                     If Line(i) = "[" Then
                         Dim X As String() = Split(ST.getFromSkobki(Line, i), "=")
 

@@ -59,7 +59,8 @@ Public Class ScriptCheck
     Sub PrintText()
         PictureBox1.BackColor = Color.Transparent
         PictureBox1.Invalidate()
-        ' A fresh bitmap clears the previous window.
+        ' A fresh bitmap clears the previous window; the old one is released.
+        If Not IsNothing(drawSurface) Then drawSurface.Dispose()
         drawSurface = New Bitmap(PictureBox1.ClientSize.Width * 5, PictureBox1.ClientSize.Height * 5)
         PictureBox1.Image = drawSurface
         UpdateCurFileDial()
@@ -79,9 +80,10 @@ Public Class ScriptCheck
         Dim i As Integer = RRes.textPointers.Item(id)
         DemoText.Text = ""
         ' A nonzero NextEowPointer means the last page stopped inside this window, so drawing
-        ' resumes there.
+        ' resumes there. It is taken once: only another page break sets it again.
         If NextEowPointer <> 0 Then
             i = NextEowPointer
+            NextEowPointer = 0
         End If
         While 1
             Dim CurByte = get2(TXT, i)

@@ -42,6 +42,10 @@ Public Class ScriptTools
             .Add(New CodeObject With {.code = 2026, .value = "Jstar"})
             .Add(New CodeObject With {.code = 2414, .value = "Jmale"})
             .Add(New CodeObject With {.code = 2415, .value = "Jfemale"})
+            ' The tags that the contact and summon exports write for these two codes. Export looks
+            ' codes up by the first match, Jmale and Jfemale.
+            .Add(New CodeObject With {.code = 2414, .value = "man"})
+            .Add(New CodeObject With {.code = 2415, .value = "woman"})
             .Add(New CodeObject With {.code = 2457, .value = "Jcircle2"})
             .Add(New CodeObject With {.code = 2476, .value = "JrotateL"})
             .Add(New CodeObject With {.code = 2477, .value = "JrotateR"})
@@ -847,8 +851,8 @@ Public Class ScriptTools
         Next
 
         ' These bytes form the first line, which importContactFile reads back as the INIT bytes
-        ' before overwriting the pointer table inside them.
-        For i As Integer = 0 To ScriptTablePointerE - 1
+        ' before overwriting the pointer table inside them: the Japanese header and table.
+        For i As Integer = 0 To ScriptTablePointerJ - 1
             BytesList.Add(JFile(i))
         Next
 
@@ -1289,7 +1293,7 @@ Public Class ScriptTools
         retFile = retFile & "[0]" & vbCrLf
         retFile = retFile & TextList(0) & vbCrLf
         cnt += 1
-        Replace(retFile, "[0611][0211][311]", "[END623]")
+        retFile = Replace(retFile, "[0611][0211][311]", "[END623]")
 
         Return retFile
     End Function

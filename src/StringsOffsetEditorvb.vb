@@ -116,9 +116,9 @@ OutText:
 
                     If Asc(str(i)) < 32 Or Asc(str(i)) = 91 Then
 
-                        ' Back up one so the For loop's Next lands on the control character or '['
-                        ' that stopped the run.
-                        i -= 1
+                        ' Back up one so the For loop's Next lands on the '[' that stopped the run.
+                        ' A control character is stepped over.
+                        If Asc(str(i)) = 91 Then i -= 1
                         Exit While
                     End If
 
@@ -303,7 +303,9 @@ OutText:
                             Dim byte1 As Byte = CurFile(CurOffs)
                             Dim byte2 As Byte = CurFile(CurOffs + 1)
 
-                            Dim loopCount As Integer = byte2 And &HF
+                            ' A code is at least its own word, also where the count is 0 (00 10
+                            ' ends a '#' line).
+                            Dim loopCount As Integer = Math.Max(byte2 And &HF, 1)
 
                             If OnlyCodes_Mode.Checked Then
                                 CurStr += "[" & byte1.ToString("X2") & byte2.ToString("X2") & "]"
@@ -544,6 +546,8 @@ OutText:
         'Aka CellSelectEvent
 
         If LineModeComplex.Checked Then Exit Sub
+        ' Clearing the rows leaves no current cell.
+        If IsNothing(DataGridView1.CurrentCell) Then Exit Sub
         If DataGridView1.CurrentCell.ColumnIndex <> 1 Then Exit Sub
 
         Dim Cell As DataGridViewCell = DataGridView1.CurrentCell

@@ -140,10 +140,13 @@ Public Class convEventToObj
 
                 Dim co1, co2, co3, co4 As Coord
                 ' Vertex indices are the last four 16-bit values of the chunk. UBound-7 is the
-                ' first of them. Triangles read only the first three and ignore the last.
-                co1 = Vertexses(System.BitConverter.ToInt16(chunk, UBound(chunk) - 7))
-                co2 = Vertexses(System.BitConverter.ToInt16(chunk, UBound(chunk) - 5))
-                co3 = Vertexses(System.BitConverter.ToInt16(chunk, UBound(chunk) - 3))
+                ' first of them. Triangles read only the first three and ignore the last. An
+                ' unknown command's chunk holds no indices there.
+                If curPoly.vertNum > 0 Then
+                    co1 = Vertexses(System.BitConverter.ToInt16(chunk, UBound(chunk) - 7))
+                    co2 = Vertexses(System.BitConverter.ToInt16(chunk, UBound(chunk) - 5))
+                    co3 = Vertexses(System.BitConverter.ToInt16(chunk, UBound(chunk) - 3))
+                End If
                 co4 = New Coord
                 If curPoly.vertNum = 4 Then
                     co4 = Vertexses(System.BitConverter.ToInt16(chunk, UBound(chunk) - 1))

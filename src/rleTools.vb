@@ -467,7 +467,7 @@ nextreps:
         Dim CurrentListOfIndexes As List(Of Integer) = CurDickBranch.Indexes
         If NextDictBranch.Indexes.Count > 1 Then
             curLevel += 1
-            GetBranch(NextDictBranch, fil, c, curLevel)
+            ret = GetBranch(NextDictBranch, fil, c, curLevel)
         Else
             ret = CurrentListOfIndexes
         End If

@@ -17,6 +17,17 @@ Public Class IsoImageTests
                    f.LowerCLUT.Checked = False
                    f.ClutShift.Value = 1
                    Assert.Equal(Red, Pixel(f, 0, 0))
+                   ' An RLE image (compression 2, 8 literal bytes) second to last: "Lower CLUT" finds none two down.
+                   File.WriteAllBytes("F0006.bin", Pack(Image(2, 5, 0, 1, 2, 2, {7, &H21, &H3, &H10, &H2, &H0, &H0, &H33, &H11}), Image(0, 6, 0, 480, 16, 1, Clut16(Red))))
+                   f.LowerCLUT.Checked = False
+                   Ui.Click(f.OPenBinBtn, Path.GetFullPath("F0006.bin"))
+                   f.SelBinFiles.SelectedIndex = 0
+                   Assert.Equal({Red, Green, Blue, Black}, Enumerable.Range(0, 4).Select(Function(x) Pixel(f, x, 0)).ToArray)
+                   f.LowerCLUT.Checked = True
+                   Ui.Click(f.ImgShow)
+                   Assert.Equal(Red, Pixel(f, 0, 0))
+                   Ui.Click(f.PngExport)
+                   Assert.StartsWith("png SAVED TO ", f.Savedlbl.Text)
                End Sub)
     End Sub
 
@@ -76,6 +87,9 @@ Public Class IsoImageTests
                        Assert.Equal(Imaging.PixelFormat.Format24bppRgb, png.PixelFormat)
                        Assert.Equal({Red, Green, Blue, White}.Select(Function(c) c.ToArgb), {png.GetPixel(0, 0), png.GetPixel(1, 0), png.GetPixel(0, 1), png.GetPixel(1, 1)}.Select(Function(c) c.ToArgb))
                    End Using
+                   ' Another image chosen empties the list: nothing is selected to export.
+                   f.EngRadio.Checked = True
+                   Assert.Empty(Ui.Click(f.PngExport))
                End Sub)
     End Sub
 End Class

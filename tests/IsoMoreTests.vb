@@ -28,8 +28,10 @@ Public Class IsoMoreTests
                    Assert.Empty(Ui.Click(f.SearchHexPattern))
                    f.HexPatternBox.Text = "0A141E"
                    Assert.Equal(1, Ui.Click(f.SearchHexPattern, "OK").Count)
-                   ' Half a byte is not searched.
+                   ' Half a byte, or none, is not searched.
                    f.HexPatternBox.Text = "0A1"
+                   Assert.Empty(Ui.Click(f.SearchHexPattern))
+                   f.HexPatternBox.Text = ""
                    Assert.Empty(Ui.Click(f.SearchHexPattern))
                End Sub)
     End Sub

@@ -101,6 +101,13 @@ Public Class IsoWriteTests
                    Assert.Equal(6144, New IO.FileInfo("pack.bin").Length)
                    Assert.Equal(before, Disc.Read(f.UserPath.Text, 1320, 2048 * 70))
                    Assert.Equal(Tuple.Create(1320, 6144), Disc.Table(f.UserPath.Text)(5))
+                   ' The free space runs from the target to the next file there: 1390 lies between files 6 and 7,
+                   ' 200000 after every file.
+                   For Each target In {1390, 200000}
+                       f.importSector.Text = target.ToString
+                       Assert.Equal({"Imported 1 files in 5 - 6144 bytes"}, Ui.Click(f.importToBin, Path.GetFullPath("0005_01_1_0"), "OK").ToArray)
+                       Assert.Equal(Tuple.Create(target, 6144), Disc.Table(f.UserPath.Text)(5))
+                   Next
                    f.EngRadio.Checked = True
                    Assert.Equal({"YOU CAN IMPORT ONLY IN USER ISO!!!"}, Ui.Click(f.importToBin, "OK").ToArray)
                End Sub)
@@ -208,6 +215,13 @@ Public Class IsoWriteTests
                    ' The table of 1119 at &HDBDC: the second picture at offset 24 of sector 0, 24 bytes less 8.
                    Dim t = Disc.Read(f.UserPath.Text, Disc.Table(f.UserPath.Text)(1119).Item1, 60000)
                    Assert.Equal({24, 0, 0, 0, 16, 0, 0, 0}, t.Skip(&HDBDC + 8).Take(8).Select(Function(b) CInt(b)).ToArray)
+                   ' A first row filtered Up, Average or Paeth has zeros above it.
+                   For Each first As Byte In {2, 3, 4}
+                       File.WriteAllBytes("1123_00_0_5.png", Png.Indexed(8, {Black, Red, Green, Blue}, {1, 2, 3, 0, 1, 2, 3, 0, 3, 3, 2, 2, 1, 1, 0, 0}, first))
+                       Ui.Click(f.PNGimport, Path.GetFullPath("1123_00_0_5.png"), "OK")
+                       Reselect(f, 1123)
+                       Assert.Equal(Image(0, 5, 0, 0, 2, 2, {&H21, &H3, &H21, &H3, &H33, &H22, &H11, 0}), f.binFile(0).Bytes)
+                   Next
                    File.WriteAllBytes("0005_02_1_5.png", {})
                    Dim said = Ui.Click(f.PNGimport, Path.GetFullPath("0005_02_1_5.png"), "OK")
                    Assert.StartsWith("Select File From CD and Proper file to import! IDs not equal!", said.Single)

@@ -93,11 +93,13 @@ Public Class RleFontTests
         Ui.Run(Sub()
                    Dim f = Ui.Main()
                    f.TabControl1.SelectedTab = f.TabPage3
-                   ' The viewer's font lies in the folder above Working DIR's default.
+                   ' The viewer's font is where "Modify font" writes it: in Export under Working DIR.
                    Dim font(32 * &H600 - 1) As Byte
                    font(32 + 0) = &H80 : font(32 + 1) = &H1 : font(32 + 2 * 3) = &H40
                    font(32 * &H123) = &H80 : font(32 * &H511) = &H40
-                   File.WriteAllBytes(ExportDir(f) & "WatchMyFont.bin.bak", font)
+                   f.WorkDir.Text = Environment.CurrentDirectory & "/"
+                   Directory.CreateDirectory("Export")
+                   File.WriteAllBytes("Export/WatchMyFont.bin.bak", font)
                    f.TextBox5.Text = "010"
                    f.TextBox5.Text = "0100"
                    Dim drawn = CType(f.PictureBox1.Image, Bitmap)

@@ -48,9 +48,18 @@ Public Class SceneryTests
                    ' File 200 has an entry after the text: the new text is followed by its own padding only.
                    Dim entry9 = Entry(1, 0, 9, {9, 9, 9, 9})
                    Disc.Write(f.UserPath.Text, 1000 + 64 * 200, SceneryPack(entry9))
+                   ' File 201: entry 9 after a gap, in the next sector; the new text ends on a sector's end.
+                   Dim gapped(2047) As Byte
+                   SceneryPack().Take(116).ToArray.CopyTo(gapped, 0)
+                   entry9.CopyTo(gapped, 120)
+                   Disc.Write(f.UserPath.Text, 1000 + 64 * 201, gapped)
+                   Dim longText(1923) As Byte
+                   Dim random As New Random(5)
+                   random.NextBytes(longText)
                    Dim folder = f.WorkDir.Text & "0181_ALL_SCENERY\"
                    Directory.CreateDirectory(folder & "Processing")
                    File.WriteAllText(folder & "Processing/0200_08_0_8_U.txt.TRNSL", "NEW SCENERY TEXT")
+                   File.WriteAllBytes(folder & "Processing/0201_08_0_8_U.txt.TRNSL", longText)
                    Assert.Equal({"Export Done"}, Ui.Click(f.Export181RUS, "OK").ToArray)
                    Dim raw = folder & "TRANSLATED_RAW\"
                    Assert.Equal(SceneryPack(), File.ReadAllBytes(raw & "0181_orig.bin"))
@@ -60,6 +69,10 @@ Public Class SceneryTests
                    Assert.Equal("NEW SCENERY TEXT", System.Text.Encoding.ASCII.GetString(Unpacked(pack.Skip(96).ToArray)))
                    Dim textSize = BitConverter.ToInt32(pack, 96 + 4)
                    Assert.Equal(entry9, pack.Skip(96 + ((textSize + 3) \ 4) * 4).Take(entry9.Length))
+                   Dim gappedPack = File.ReadAllBytes(raw & "0201_rus.bin")
+                   Assert.Equal(2048, 96 + BitConverter.ToInt32(gappedPack, 96 + 4))
+                   Assert.Equal(entry9, gappedPack.Skip(2048).Take(entry9.Length))
+                   Assert.Equal(4096, gappedPack.Length)
 
                    ' Laid out one after another from file 181's sector; the pack of 200 with them.
                    ' Under Mono the packs' backslash names are files beside that folder: into it they go.
@@ -72,7 +85,8 @@ Public Class SceneryTests
                    Dim table = Disc.Table(f.UserPath.Text)
                    Dim first = 1000 + 64 * 181
                    Assert.Equal(Tuple.Create(first, 2048), table(181))
-                   Assert.Equal(Tuple.Create(first + 396, 2048), table(577))
+                   ' 201's pack takes two sectors.
+                   Assert.Equal(Tuple.Create(first + 397, 2048), table(577))
                    Assert.Equal(pack, Disc.Read(f.UserPath.Text, first + 19, 2048))
                End Sub)
     End Sub
@@ -100,6 +114,12 @@ Public Class SceneryTests
                    Assert.Equal(Tuple.Create(first + 48, 2048), table(229))
                    Assert.Equal(d.Sectors(230), table(230).Item1)
                    Assert.Equal(Enumerable.Repeat(CByte(229), 2048), Disc.Read(f.UserPath.Text, first + 48, 2048))
+                   ' An _orig.bin keeps its raw size: 3000 bytes take two sectors.
+                   File.WriteAllBytes(raw & "/0181_orig.bin", Enumerable.Repeat(CByte(181), 3000).ToArray)
+                   Assert.Equal({"!!!OVERLOAD at file 229", "Files Imported"}, Ui.Click(f.SceneryImport, "OK", "OK").ToArray)
+                   table = Disc.Table(f.UserPath.Text)
+                   Assert.Equal(Tuple.Create(first, 3000), table(181))
+                   Assert.Equal(first + 2, table(182).Item1)
                End Sub)
     End Sub
 

@@ -122,13 +122,14 @@ Public Class ScriptTests
                    f.TabControl1.SelectedTab = f.TabPage6
                    Dim folder = ExportDir(f) & "1075_Battle_Contacts"
                    Directory.CreateDirectory(folder)
-                   ' Four pairs: two Japanese entries (words, 03 11 ends one), their English (bytes, 03 ends one),
-                   ' each pair's English its own. Written out of name order, the _J in another order than the _E.
+                   ' Four pairs: two Japanese entries (words, 03 11 ends one), their English (bytes, 03 ends one, and
+                   ' a third entry), each pair's English its own. Written out of name order, the _J in another order
+                   ' than the _E.
                    For Each n In {3, 1, 4, 2}
                        File.WriteAllBytes(Path.Combine(folder, "000" & n & "_J"), Header(12).Concat({0, 0, 10, 0, &H41, 0, &H42, 0, 1, &H11, &H43, 0, 3, &H11, &H44, 0, 3, &H11}).ToArray)
                    Next
                    For Each n In {2, 4, 1, 3}
-                       File.WriteAllBytes(Path.Combine(folder, "000" & n & "_E"), Header(12).Concat({0, 0, 8, 0}).Concat(System.Text.Encoding.ASCII.GetBytes("Hello" & Chr(1) & n & Chr(3) & "Bye" & n & Chr(3))).ToArray)
+                       File.WriteAllBytes(Path.Combine(folder, "000" & n & "_E"), Header(14).Concat({0, 0, 8, 0, 13, 0}).Concat(System.Text.Encoding.ASCII.GetBytes("Hello" & Chr(1) & n & Chr(3) & "Bye" & n & Chr(3) & "X" & Chr(3))).ToArray)
                    Next
                    Assert.Equal({"Converted 8 dialogs!"}, Ui.Click(f.ExportContact, "OK").ToArray)
                    Dim separator = New String("\"c, 51)
@@ -137,11 +138,12 @@ Public Class ScriptTests
                        Assert.Equal(Lines("9,9,9,9,8,0,12,0,0,0,10,0", separator, "\\Hello", "\\" & n, "[0]", "AB", "C[311]", separator, "\\Bye" & n, "[1]", "D[311]", ""), exported)
                    Next
 
-                   ' Translated: both entries the same text, stored once; pointers into the dialogs.
-                   File.WriteAllText("0001_tr.txt", Lines("9,9,9,9,8,0,12,0,0,0,10,0", separator, "\\Hello", "[0]", "Hi there[311]", separator, "\\Bye", "[1]", "Hi there[311]", ""), Cp1251)
+                   ' Translated: both entries the same text, stored once; pointers into the dialogs. [man] is the
+                   ' male sign's tag, as the export writes it.
+                   File.WriteAllText("0001_tr.txt", Lines("9,9,9,9,8,0,12,0,0,0,10,0", separator, "\\Hello", "[0]", "[man]Hi there[311]", separator, "\\Bye", "[1]", "[man]Hi there[311]", ""), Cp1251)
                    Dim said = Ui.Click(f.ConvertContactScript, Path.GetFullPath("0001_tr.txt"), "OK")
                    Assert.Equal({"Success! Converted 1 file(s)" & vbCrLf & "Overall Dialogs Count: 2" & vbCrLf & "Overall Lines Count: 0"}, said.ToArray)
-                   Assert.Equal(Header(12).Concat({0, 0, 0, 0}).Concat(Packed("Hi there")).Concat({3, &H11}).ToArray, File.ReadAllBytes("0001_tr.txt.ContTRNSL"))
+                   Assert.Equal(Header(12).Concat({0, 0, 0, 0, &H6E, 9}).Concat(Packed("Hi there")).Concat({3, &H11}).ToArray, File.ReadAllBytes("0001_tr.txt.ContTRNSL"))
                    ' A dialog number out of order stops; a count of pointers unlike the table's is reported.
                    File.WriteAllText("0002_tr.txt", Lines("9,9,9,9,8,0,12,0,0,0,10,0", separator, "[0]", "A[311]", separator, "[5]", "B[311]", ""), Cp1251)
                    said = Ui.Click(f.ConvertContactScript, Path.GetFullPath("0002_tr.txt"), "OK", "OK")
@@ -171,7 +173,7 @@ Public Class ScriptTests
                    Assert.Equal({"Converted 4 dialogs!"}, Ui.Click(f.Summon_Export, "OK").ToArray)
                    For n = 1 To 4
                        Dim exported = File.ReadAllText(folder & "\Processing\Back\000" & n & "_U_exp.txt", Cp1251)
-                       Assert.Equal(Lines(New String("\"c, 51), "\\Hello" & n, "[0]", "AB", "C[0611][0211][311]", ""), exported)
+                       Assert.Equal(Lines(New String("\"c, 51), "\\Hello" & n, "[0]", "AB", "C[END623]", ""), exported)
                    Next
 
                    Dim processing = folder & "\Processing\"

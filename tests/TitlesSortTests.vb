@@ -60,6 +60,10 @@ Public Class TitlesSortTests
                    Assert.Equal({"One", "Two", Nothing}, Grid(f).Take(3))
                    Assert.Equal({"Error reading tgable! Pleasem, resave!"}, Ui.Click(f.SaveTit, "OK").ToArray)
                    Assert.Equal("One" & vbCrLf & "Two", File.ReadAllText(saved))
+                   ' Written into the image, the rows left empty are empty titles.
+                   Ui.Click(f.SaveTitles)
+                   Dim titles = Disc.Read(f.UserPath.Text, Disc.Table(f.UserPath.Text)(1126).Item1, 20480).Skip(&H35EC).Take(9)
+                   Assert.Equal({15, 40, 31, &H80, 20, 49, 41, &H80, &H80}, titles.Select(Function(b) CInt(b)).ToArray)
                End Sub)
     End Sub
 

@@ -6,8 +6,9 @@ Public Class WindowTests
 
     ''' <summary>
     ''' The script viewer's files: its 12x12 font, where glyph H has the first pixel of its first row,
-    ''' and in its folder two scripts, each window of two pages: a1 of two windows (yellow H, then Hi;
-    ''' Hello, then Bye) and b2 of one (Other, then More). Returns the folder.
+    ''' and in its folder two scripts, each window of two pages: a1 of two windows (yellow H, then Hi,
+    ''' which ends where the next window begins; Hello, then Bye) and b2 of one (Other, then More).
+    ''' Returns the folder.
     ''' </summary>
     Private Shared Function ViewerFiles(f As renbeRel.Form1) As String
         Dim font(1152 + 18 * 256) As Byte
@@ -16,7 +17,7 @@ Public Class WindowTests
         Dim folder = f.WorkDir.Text & "0181_ALL_SCENERY\Processing"
         Directory.CreateDirectory(folder)
         Dim pageBreak = New Byte() {6, &H11, 2, &H11}
-        Dim first = New Byte() {&H1D, &H12, 11, 0}.Concat(Packed("H")).Concat(pageBreak).Concat(Packed("Hi")).Concat(EndOfDialog).ToArray
+        Dim first = New Byte() {&H1D, &H12, 11, 0}.Concat(Packed("H")).Concat(pageBreak).Concat(Packed("Hi")).ToArray
         Dim second = Packed("Hello").Concat(pageBreak).Concat(Packed("Bye")).Concat(EndOfDialog).ToArray
         File.WriteAllBytes(folder & "/a1.TRNSL", Resource(first.Concat(second).ToArray, 0, first.Length))
         File.WriteAllBytes(folder & "/b2.TRNSL", Resource(Packed("Other").Concat(pageBreak).Concat(Packed("More")).Concat(EndOfDialog).ToArray, 0))
@@ -163,6 +164,17 @@ Public Class WindowTests
                    e.DataGridView1.Rows(0).Cells(1).Value = New String("x"c, 40)
                    Assert.Equal({"SIZE EXCEED! 64"}, Ui.Click(e.SaveBtn, "OK").ToArray)
                    Assert.Equal(saved, Disc.Read(f.UserPath.Text, Disc.Table(f.UserPath.Text)(63).Item1, 4096))
+                   ' A '#' line ends with the code 00 10, which complex mode reads as one code word.
+                   e.DataGridView1.Rows(0).Cells(1).Value = "#Hi"
+                   Ui.Click(e.SaveBtn, "OK")
+                   e.LineModeComplex.Checked = True
+                   Ui.Click(e.LoadBtn)
+                   Assert.Equal({"Hi[0010]Sold[END311]", "Sold[END311]", "[END311]"}, Cells(e, 1))
+                   ' A control character, such as a tab, ends a run and is left out.
+                   e.DataGridView1.Rows(1).Cells(1).Value = "A" & vbTab & "B"
+                   Ui.Click(e.SaveBtn, "OK")
+                   Assert.Equal({3, 0, 0, 0, 16, 0, 0, 0, 30, 0, 0, 0, 34, 0, 0, 0, &H48, 0, &H69, 0, 0, &H10, 4, &H20, &H53, &H6F, &H6C, &H64, 3, &H11, &H41, 0, &H42, 0, 3, &H11},
+                                Disc.Read(f.UserPath.Text, Disc.Table(f.UserPath.Text)(63).Item1, 4096).Skip(100).Take(36).Select(Function(b) CInt(b)).ToArray)
                    e.FileID.Text = "shop"
                    Assert.Equal({"FILE ID IS NOT NUMERIC!"}, Ui.Click(e.LoadBtn, "OK").ToArray)
                    e.FileID.Text = "63"
