@@ -12,7 +12,8 @@ Public Class pngImage
 
 
     Sub InitBitMap(ByVal path As String)
-        IMG = Bitmap.FromFile(path)
+        ' Read through a copy in memory, so the file is not kept open.
+        IMG = New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(path)))
     End Sub
 
     Public Function makeBigTexturePng(ByRef cluts As List(Of List(Of Byte)), ByRef pics As List(Of List(Of Byte)))
@@ -30,8 +31,9 @@ Public Class pngImage
         tmpChunk.Data.Add(0)
         Chunks.Add(tmpChunk)
         'функции моего приложения снижают цветовую глубину до 5 бит на канал
+        ' For truecolour tRNS names one colour, 2 bytes a channel: black (0, 0, 0) is transparent.
         tmpChunk = New Chunk With {.Type = "tRNS"}
-        tmpChunk.Data.Add(0)
+        tmpChunk.Data.AddRange(New Byte() {0, 0, 0, 0, 0, 0})
         Chunks.Add(tmpChunk)
         tmpChunk = New Chunk With {.Type = "IDAT"}
         Dim imgData = New List(Of Byte)

@@ -15,23 +15,24 @@ Partial Public Class Form1
         If Write = True Then
             If Not IsNumeric(textb.Text) Then MsgBox("Not Numeric textBox!", MsgBoxStyle.Critical) : Exit Sub
         End If
+        ' Using closes the file also when a read past its end or a value outside 0-255 throws.
         If Write = False Then
-            Dim fs As New FileStream(userF, FileMode.Open, FileAccess.Read)
-            Dim reader As BinaryReader = New BinaryReader(fs)
-            reader.BaseStream.Position = address
-            Dim smplowbyte = reader.ReadBytes(1)
-            textb.Text = smplowbyte(0)
-            reader.Dispose()
-            fs.Dispose()
+            Using fs As New FileStream(userF, FileMode.Open, FileAccess.Read)
+                Dim reader As BinaryReader = New BinaryReader(fs)
+                reader.BaseStream.Position = address
+                Dim smplowbyte = reader.ReadBytes(1)
+                textb.Text = smplowbyte(0)
+                reader.Dispose()
+            End Using
         Else
-            Dim fs As New FileStream(userF, FileMode.Open, FileAccess.Write)
-            Dim writer As BinaryWriter = New BinaryWriter(fs)
-            writer.BaseStream.Position = address
-            ' Values outside 0-255 throw here.
-            Dim newlow() As Byte = {Convert.ToByte(textb.Text)}
-            writer.Write(newlow, 0, 1)
-            writer.Dispose()
-            fs.Dispose()
+            Using fs As New FileStream(userF, FileMode.Open, FileAccess.Write)
+                Dim writer As BinaryWriter = New BinaryWriter(fs)
+                writer.BaseStream.Position = address
+                ' Values outside 0-255 throw here.
+                Dim newlow() As Byte = {Convert.ToByte(textb.Text)}
+                writer.Write(newlow, 0, 1)
+                writer.Dispose()
+            End Using
         End If
     End Sub
     Private Sub PatchCytyTextCoords_Click(sender As Object, e As EventArgs) Handles PatchCytyTextCoords.Click

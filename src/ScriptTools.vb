@@ -205,6 +205,7 @@ Public Class ScriptTools
                                     ElseIf sk = "EOD3" Then
                                         TextBlock.AddRange({&H3, &H11})
                                         Textcounter += 1
+                                        If Textcounter > TextPointers.Count - 1 Then Exit Do
                                         mainList(TextPointers(Textcounter)) = BitConverter.GetBytes(TextBlock.Count)(0)
                                         mainList(TextPointers(Textcounter) + 1) = BitConverter.GetBytes(TextBlock.Count)(1)
                                         mainList(TextPointers(Textcounter) + 2) = BitConverter.GetBytes(TextBlock.Count)(2)

@@ -21,7 +21,8 @@ Public Class StringsOffsetEditorvb
                 If value(0) = "#" Then
                     YourSize += (value.ToString.Length - 1) * 2 + 2
                 Else
-                    YourSize += 2 + value.ToString.Length
+                    ' Save pads each odd-length run to an even size.
+                    YourSize += 2 + value.ToString.Length + (value.ToString.Length And 1)
                 End If
             Next
 
@@ -43,6 +44,7 @@ Public Class StringsOffsetEditorvb
                         GoTo OutText
                     End If
                 Next
+                If IsNothing(row.Cells(1).Value) Then Continue For
                 Dim rs As String = row.Cells(1).Value.ToString
                 lineCompiled = CompileLine(rs)
                 YourSize += lineCompiled.Count
@@ -412,10 +414,10 @@ OutText:
 
             If found Then Continue For
 
-            Dim temp As String = row.Cells(1).Value.ToString
+            Dim temp As String = row.Cells(1).Value
 
-            ' An empty line still gets an offset, the current end. Nothing is appended, so it
-            ' shares its position with the next string.
+            ' An empty or missing line still gets an offset, the current end. Nothing is appended,
+            ' so it shares its position with the next string.
             If temp = "" Then
                 'Just pass lines, no matter
             Else
