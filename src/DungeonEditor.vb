@@ -130,7 +130,7 @@ Public Class DungeonEditor
         End If
     End Sub
 
-    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles SaveToISO.Click
+    Private Sub SaveToISO_Click(sender As Object, e As EventArgs) Handles SaveToISO.Click
         Dim isoIO As New ISOTools
         Dim rleIO As New rleTools
 

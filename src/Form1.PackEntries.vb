@@ -526,23 +526,23 @@ ImgMod:
         PatchBytes(FontWide1, &H1B564, False)
     End Sub
 
-    Private Sub WriteFontWide3_Click(sender As Object, e As EventArgs) Handles WriteFontWide1.Click
+    Private Sub WriteFontWide1_Click(sender As Object, e As EventArgs) Handles WriteFontWide1.Click
         PatchBytes(FontWide1, &H1B564, True)
     End Sub
 
-    Private Sub ReadFontWide22_Click(sender As Object, e As EventArgs) Handles coordMultiAsmRd.Click
+    Private Sub coordMultiAsmRd_Click(sender As Object, e As EventArgs) Handles coordMultiAsmRd.Click
         PatchBytes(TextCharSpacer, &H1D2B0, False)
     End Sub
 
-    Private Sub WriteFontWide2_Click(sender As Object, e As EventArgs) Handles coordMultiAsmWr.Click
+    Private Sub coordMultiAsmWr_Click(sender As Object, e As EventArgs) Handles coordMultiAsmWr.Click
         PatchBytes(TextCharSpacer, &H1D2B0, True)
     End Sub
 
-    Private Sub ReadFontWide33_Click(sender As Object, e As EventArgs) Handles DialLeftSpaceRd.Click
+    Private Sub DialLeftSpaceRd_Click(sender As Object, e As EventArgs) Handles DialLeftSpaceRd.Click
         PatchBytes(DialLeftSpaceText, &H8BA3D, False)
     End Sub
 
-    Private Sub WriteFontWide1_Click(sender As Object, e As EventArgs) Handles DialLeftSpaceWr.Click
+    Private Sub DialLeftSpaceWr_Click(sender As Object, e As EventArgs) Handles DialLeftSpaceWr.Click
         PatchBytes(DialLeftSpaceText, &H8BA3D, True)
     End Sub
 End Class

@@ -326,7 +326,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub ConvertContact_Click(sender As Object, e As EventArgs) Handles ExportContact.Click
+    Private Sub ExportContact_Click(sender As Object, e As EventArgs) Handles ExportContact.Click
         Dim USAfiles As List(Of String) = IO.Directory.GetFiles("D:\Games\PSX\Persona.2.Innocent.Sin\Export\1075_Battle_Contacts", "*_J").OrderBy(Function(x) x).ToList
         Dim RUSfiles As List(Of String) = IO.Directory.GetFiles("D:\Games\PSX\Persona.2.Innocent.Sin\Export\1075_Battle_Contacts", "*_E*").OrderBy(Function(x) x).ToList
         Dim folder As String = "D:\Games\PSX\Persona.2.Innocent.Sin\Export\1075_Battle_Contacts\Processing\Back\"

@@ -570,7 +570,7 @@ OutText:
         End If
     End Sub
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles tempSave.Click
+    Private Sub tempSave_Click(sender As Object, e As EventArgs) Handles tempSave.Click
         'Saving current string settings, as a
         'XXXX_XXXXXX_someNameOFSetName.someAdd
 
@@ -600,7 +600,7 @@ OutText:
         My.Computer.FileSystem.WriteAllText(FullPath, ToWrite, False)
     End Sub
 
-    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles tempLoad.Click
+    Private Sub tempLoad_Click(sender As Object, e As EventArgs) Handles tempLoad.Click
         'Parsing SetName from file
         Form1.OpenFileDialog1.InitialDirectory = "D:\Games\PSX\Persona.2.Innocent.Sin\Export\0063_SHOPS_CODE\EDITOR\TEMP_TEXT\"
         If Form1.OpenFileDialog1.ShowDialog = DialogResult.OK Then
