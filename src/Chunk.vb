@@ -262,7 +262,7 @@ Public Class pngImage
         Return {r, g, b}
     End Function
 
-    Function Convert888To565(ByRef col As Color)
+    Function Convert888To1555(ByRef col As Color)
         Dim b1 As Byte = col.R
         Dim b2 As Byte = col.G
         Dim b3 As Byte = col.B
@@ -299,7 +299,7 @@ Public Class pngImage
         Else
             bit = 16
         End If
-        Dim compresseData = New List(Of Byte)
+        Dim imgData = New List(Of Byte)
         Dim idat = GetChunks("IDAT")
         Dim tmpIDAT = New List(Of Byte)
         ' The zlib stream may span several IDAT chunks, so their data is joined before it is
@@ -308,18 +308,18 @@ Public Class pngImage
             tmpIDAT.AddRange(idatChunk.Data)
         Next
         Dim tmpUnzip As Byte() = Ionic.Zlib.ZlibStream.UncompressBuffer(tmpIDAT.ToArray)
-        compresseData.AddRange(tmpUnzip.ToList)
+        imgData.AddRange(tmpUnzip.ToList)
         Dim X = 0
         Dim Y = 0
 
         ' Starting at 1 skips the first row's filter byte.
         Dim i = 1
-        If bit = 4 Or bit = 8 Then UnfilterNew(compresseData, Width, Heigth)
+        If bit = 4 Or bit = 8 Then UnfilterNew(imgData, Width, Heigth)
         Do
             Select Case bit
                 Case 4
-                    Dim b1 = compresseData(i)
-                    Dim b2 = compresseData(i + 1)
+                    Dim b1 = imgData(i)
+                    Dim b2 = imgData(i + 1)
                     i += 1
                     ' Packs two one-byte indices into one byte, first pixel in the low nibble.
                     ' This mirrors the 4-bit export in GeneratePngChunks.
@@ -328,19 +328,19 @@ Public Class pngImage
                     Y += 2
                 Case 8
                     If X = Heigth Then Exit Do
-                    retDat.Add(compresseData(i))
+                    retDat.Add(imgData(i))
                     Y += 1
                 Case 16
                     ' Y is the column and X the row here. 16-bit import reads pixels from IMG, so
                     ' InitBitMap must run first.
                     Dim p24bit As Color = IMG.GetPixel(Y, X)
-                    Dim short5 As Integer = Convert888To565(p24bit)
+                    Dim short5 As Integer = Convert888To1555(p24bit)
                     retDat.AddRange({BitConverter.GetBytes(short5)(0), BitConverter.GetBytes(short5)(1)})
                     Y += 1
             End Select
             ' At the end of a row, the extra i += 1 steps over the next row's filter byte.
             If Y >= Width Then 'So, we have go to the next X-line
-                If i >= compresseData.Count - 1 Then Exit Do
+                If i >= imgData.Count - 1 Then Exit Do
                 'after going to next X, clear the current Y and go ahead X+=1 i = next filter byte
                 Y = 0
                 X += 1

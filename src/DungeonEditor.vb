@@ -154,7 +154,7 @@ Public Class DungeonEditor
 
         Dim sizeB As Integer = flUnr.Bytes.Count
 
-        Form1.binFile(0).Bytes = rleIO.decodeRLEnew(CurFileUnrle, flUnr).ToArray
+        Form1.binFile(0).Bytes = rleIO.encodeRLEnew(CurFileUnrle, flUnr).ToArray
         Form1.binFile(0).BytesAfter = 0
 
         Dim sizeA As Integer = Form1.binFile(0).Bytes.Count

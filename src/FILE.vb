@@ -11,7 +11,7 @@ Public Class ScriptFile
     Public CharsCount As Integer
 
     Public hz1 As Integer
-    Public hz2 As Integer
+    Public CharsPointer As Integer
     Public refstable As List(Of Integer) 'Int32
 
     Public RefsTablePointer As Integer  'Int32

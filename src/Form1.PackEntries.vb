@@ -19,7 +19,7 @@ Partial Public Class Form1
         Dim rle As New rleTools
         Dim filebytes As Byte() = My.Computer.FileSystem.ReadAllBytes(unRLEfile.Text)
         ' Packed as a type-1 entry with the ID from "ID in packet", as the packs hold it.
-        Dim rleBytes = rle.decodeRLEnew(filebytes, New rleFile With {.Type = 1, .ID = encodeID.Text}).ToArray
+        Dim rleBytes = rle.encodeRLEnew(filebytes, New rleFile With {.Type = 1, .ID = encodeID.Text}).ToArray
         If SaveFileDialog1.ShowDialog <> DialogResult.OK Then
             Return
         End If

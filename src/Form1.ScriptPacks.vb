@@ -71,7 +71,7 @@ Partial Public Class Form1
                 Dim rleF As rleFile = binFile(8)
                 Dim file_bytes = My.Computer.FileSystem.ReadAllBytes(files_eng_txt(NEED_FILE))
                 ' The replacement goes back into binFile so the packing loop below picks it up.
-                binFile(8).Bytes = rletool.decodeRLEnew(file_bytes, rleF).ToArray
+                binFile(8).Bytes = rletool.encodeRLEnew(file_bytes, rleF).ToArray
                 binFile(8).BytesAfter = 0
 
                 Dim last_eng_sectorindex As Integer = 0
@@ -190,7 +190,7 @@ Partial Public Class Form1
                 ' For city scripts the text lives in the last entry, not a fixed index.
                 Dim rleF As rleFile = binFile(binFile.Count - 1)
                 Dim file_bytes = My.Computer.FileSystem.ReadAllBytes(files_eng_txt(NEED_FILE))
-                binFile(binFile.Count - 1).Bytes = rletool.decodeRLEnew(file_bytes, rleF).ToArray
+                binFile(binFile.Count - 1).Bytes = rletool.encodeRLEnew(file_bytes, rleF).ToArray
 
                 Dim last_eng_sectorindex As Integer = 0
                 Dim packedfile As New List(Of Byte)
@@ -373,18 +373,18 @@ Partial Public Class Form1
         Dim unpacked As New List(Of Byte())
         Dim eventBin As Byte() = My.Computer.FileSystem.ReadAllBytes("D:\Games\PSX\Persona 2 - Innocent Sin USA\PSP_GAME\USRDIR\pack\unpack\event.bin")
         ' event.bin starts with 397 eight-byte entries. The first word is the start offset and the
-        ' second is used as the end offset, so the length is sizw - addr. For example, 4000 and
+        ' second is used as the end offset, so the length is endAddr - addr. For example, 4000 and
         ' 9000 give 5000 bytes.
         Dim names As New List(Of String)
         Dim bCount = 0
 
         Do
             Dim addr = BitConverter.ToInt32(eventBin, bCount * 8)
-            Dim sizw = BitConverter.ToInt32(eventBin, bCount * 8 + 4)
+            Dim endAddr = BitConverter.ToInt32(eventBin, bCount * 8 + 4)
             ' A VB array's bound is its last index, so this array is one byte longer than the copy
             ' and its last byte stays zero.
-            Dim packedSub(sizw - addr) As Byte
-            Array.Copy(eventBin, addr, packedSub, 0, (sizw - addr))
+            Dim packedSub(endAddr - addr) As Byte
+            Array.Copy(eventBin, addr, packedSub, 0, (endAddr - addr))
 
             Dim filenam As String = ""
             ' Reads nine characters from offset 10, just past the fixed 10-byte gzip header, where

@@ -283,7 +283,7 @@ Partial Public Class Form1
             Exit Sub
         End If
         Dim st As New ScriptTools
-        Dim exclusive1 As New List(Of Byte)
+        Dim EntryBytes As New List(Of Byte)
 
         For Each fil In OpenFileDialog1.FileNames
             ' The file name must have at least four numeric parts separated by "_". The first is
@@ -297,24 +297,24 @@ Partial Public Class Form1
             End If
             Dim pimg = My.Computer.FileSystem.ReadAllBytes(fil).ToList
             Dim rf = binFile(id2)
-            Dim asd As New pngImage
-            asd.InitBitMap(fil)
-            Dim rawsh = asd.ParsePNGgetData(pimg, rf)
+            Dim png As New pngImage
+            png.InitBitMap(fil)
+            Dim rawsh = png.ParsePNGgetData(pimg, rf)
             If rawsh.Count = 0 Then
                 MsgBox("ERROR! Returned EmptyData???")
                 Exit Sub
             End If
             Dim rlt As New rleTools
             If rf.Compr = 0 Then
-                exclusive1 = rlt.MakeUncompressedImage(rawsh.ToArray, rf)
+                EntryBytes = rlt.MakeUncompressedImage(rawsh.ToArray, rf)
             Else
-                exclusive1 = rlt.decodeRLE2images(rawsh.ToArray, rf)
+                EntryBytes = rlt.encodeRLE2images(rawsh.ToArray, rf)
             End If
-            If exclusive1.Count = 0 Then
+            If EntryBytes.Count = 0 Then
                 MsgBox("Import Error in file #" & id2)
                 Exit Sub
             End If
-            binFile(id2).Bytes = exclusive1.ToArray
+            binFile(id2).Bytes = EntryBytes.ToArray
             ' Replaced entries drop their trailing padding.
             binFile(id2).BytesAfter = 0
         Next

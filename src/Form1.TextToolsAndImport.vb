@@ -156,10 +156,10 @@ Partial Public Class Form1
         If TextBox5.Text.Length Mod 4 > 0 Then Exit Sub
         drawSurface = New Bitmap(PictureBox1.ClientSize.Width, PictureBox1.ClientSize.Height)
         PictureBox1.Image = drawSurface
-        Dim MotionHex As Byte() = System.Runtime.Remoting.Metadata.W3cXsd2001.SoapHexBinary.Parse(TextBox5.Text).Value
-        If MotionHex.Length = 0 Then Exit Sub
+        Dim HexBytes As Byte() = System.Runtime.Remoting.Metadata.W3cXsd2001.SoapHexBinary.Parse(TextBox5.Text).Value
+        If HexBytes.Length = 0 Then Exit Sub
         Dim pen As New FontTools
-        pen.DrawChars(MotionHex.ToList, drawSurface)
+        pen.DrawChars(HexBytes.ToList, drawSurface)
     End Sub
     ''' <summary>
     ''' Returns the first index where the whole pattern matches, or -1. A pattern longer than the
@@ -185,7 +185,7 @@ Partial Public Class Form1
         ' Hex must come in byte pairs, at least one. Every file that contains the pattern gets its
         ' own message.
         If HexPatternBox.Text.Length Mod 2 > 0 Or HexPatternBox.Text.Length = 0 Then Exit Sub
-        Dim MotionHex As Byte() = System.Runtime.Remoting.Metadata.W3cXsd2001.SoapHexBinary.Parse(HexPatternBox.Text).Value
+        Dim HexBytes As Byte() = System.Runtime.Remoting.Metadata.W3cXsd2001.SoapHexBinary.Parse(HexPatternBox.Text).Value
         Dim rle As New rleTools
         For F As Integer = 0 To binFile.Count - 1
             Dim Res As Byte()
@@ -198,7 +198,7 @@ Partial Public Class Form1
             Else
                 Res = binFile(F).Bytes.ToArray
             End If
-            Dim SuccF = ByteSearch(Res, MotionHex)
+            Dim SuccF = ByteSearch(Res, HexBytes)
             ' Assumes SelBinFiles lists entries in the same order as binFile.
             If SuccF > -1 Then MsgBox("FOUND! " & vbNewLine & "In " & F & " _ " & SelBinFiles.Items(F).ToString)
         Next
@@ -219,7 +219,7 @@ Partial Public Class Form1
         OpenFileDialog1.Multiselect = False
         Dim txtT As New ScriptTools
         For Each File As String In OpenFileDialog1.FileNames
-            Dim WavTOrle As New List(Of Byte)
+            Dim EntryBytes As New List(Of Byte)
             ' The file name must read CDindex_binFileindex_type_Compr. With fewer than four
             ' underscore parts, or a non-numeric part, CInt or the indexing throws.
             Dim Fexact = Split(Path.GetFileNameWithoutExtension(File), "_")
@@ -241,44 +241,44 @@ Partial Public Class Form1
                     If ForceRle.Checked = True Then
                         If MsgBox("Warning! Source File Is not Compressed! Continue??", MsgBoxStyle.YesNo) <> MsgBoxResult.Yes Then Exit Sub
                         Dim rle3 As New rleTools
-                        WavTOrle = rle3.decodeRLEnew(FileBytes, RleF)
+                        EntryBytes = rle3.encodeRLEnew(FileBytes, RleF)
                     Else
                         ' Header: Type, 0, low two bytes of ID, then total length including these
                         ' 8 bytes, low byte first. For example, a 100-byte file gets a length
                         ' field of 108.
-                        WavTOrle.Add(RleF.Type)
-                        WavTOrle.Add(0)
-                        WavTOrle.Add(BitConverter.GetBytes(RleF.ID)(0))
-                        WavTOrle.Add(BitConverter.GetBytes(RleF.ID)(1))
-                        WavTOrle.Add(BitConverter.GetBytes(FileBytes.Count + 8)(0))
-                        WavTOrle.Add(BitConverter.GetBytes(FileBytes.Count + 8)(1))
-                        WavTOrle.Add(BitConverter.GetBytes(FileBytes.Count + 8)(2))
-                        WavTOrle.Add(BitConverter.GetBytes(FileBytes.Count + 8)(3))
-                        WavTOrle.AddRange(FileBytes.ToList)
+                        EntryBytes.Add(RleF.Type)
+                        EntryBytes.Add(0)
+                        EntryBytes.Add(BitConverter.GetBytes(RleF.ID)(0))
+                        EntryBytes.Add(BitConverter.GetBytes(RleF.ID)(1))
+                        EntryBytes.Add(BitConverter.GetBytes(FileBytes.Count + 8)(0))
+                        EntryBytes.Add(BitConverter.GetBytes(FileBytes.Count + 8)(1))
+                        EntryBytes.Add(BitConverter.GetBytes(FileBytes.Count + 8)(2))
+                        EntryBytes.Add(BitConverter.GetBytes(FileBytes.Count + 8)(3))
+                        EntryBytes.AddRange(FileBytes.ToList)
                     End If
                     ' Pads to a multiple of 4. For example, 110 bytes get 2 zeros and become 112.
-                    Dim newpadD = WavTOrle.Count Mod 4
+                    Dim newpadD = EntryBytes.Count Mod 4
                     If newpadD > 0 Then
                         newpadD = 4 - newpadD
                     End If
                     For i As Integer = 0 To newpadD - 1
-                        WavTOrle.Add(0)
+                        EntryBytes.Add(0)
                     Next
                 Else
                     Dim rle2 As New rleTools
-                    WavTOrle = rle2.decodeRLEnew(FileBytes, RleF)
+                    EntryBytes = rle2.encodeRLEnew(FileBytes, RleF)
                 End If
             Else
-                WavTOrle = FileBytes.ToList
+                EntryBytes = FileBytes.ToList
             End If
             ' An empty result stops the import before anything is written to the image.
-            If WavTOrle.Count = 0 Then MsgBox("Import Error in file #" & binFileindex) : Exit Sub
+            If EntryBytes.Count = 0 Then MsgBox("Import Error in file #" & binFileindex) : Exit Sub
 
-            binFile(binFileindex).Bytes = WavTOrle.ToArray
+            binFile(binFileindex).Bytes = EntryBytes.ToArray
 
             ' Replaces the old trailing gap with the padding the new bytes need to end on 4 bytes
             ' (0 for the branches above that pad already).
-            binFile(binFileindex).BytesAfter = (4 - WavTOrle.Count Mod 4) Mod 4
+            binFile(binFileindex).BytesAfter = (4 - EntryBytes.Count Mod 4) Mod 4
 
         Next
 
@@ -382,18 +382,18 @@ Partial Public Class Form1
             Dim baseAddress = F * 8 + startup - 8
             ' Bytes 0-1 hold the offset within the sector and bytes 2-3 the sector index. For
             ' example, address 10300 gives sector 5, offset 60.
-            Dim offset As Short = addr(F) \ 2048
-            Dim offset2 As Short = addr(F) Mod 2048
+            Dim sector As Short = addr(F) \ 2048
+            Dim offset As Short = addr(F) Mod 2048
 
             If F = 0 Then
                 CDFile(baseAddress + 8) = addr(2) \ 2048
                 CDFile(baseAddress + 8) = 0
                 F += 1
             Else
-                CDFile(baseAddress) = BitConverter.GetBytes(offset2)(0)
-                CDFile(baseAddress + 1) = BitConverter.GetBytes(offset2)(1)
-                CDFile(baseAddress + 2) = BitConverter.GetBytes(offset)(0)
-                CDFile(baseAddress + 3) = BitConverter.GetBytes(offset)(1)
+                CDFile(baseAddress) = BitConverter.GetBytes(offset)(0)
+                CDFile(baseAddress + 1) = BitConverter.GetBytes(offset)(1)
+                CDFile(baseAddress + 2) = BitConverter.GetBytes(sector)(0)
+                CDFile(baseAddress + 3) = BitConverter.GetBytes(sector)(1)
                 ' Sector count plus 3. For example, 5000 bytes give 5. A value over 255 overflows
                 ' when stored as a byte.
                 Dim datasize As Integer = binFile(F).Bytes.Count \ 2048 + 3

@@ -437,7 +437,7 @@ Public Class ScriptTools
     ''' </summary>
     Function compileData(ByRef JRes As ScriptFile) 'компилируем данные секций
         Dim outS As String = "-----INIT SECTION" & vbCrLf
-        outS = outS & String.Format("{0},{1},{2},{3},{4},{5}", JRes.hz1, JRes.hz2, JRes.CharsCount, JRes.RefsTablePointer, JRes.ScriptTablePointer, JRes.StartTextPointer) & vbCrLf
+        outS = outS & String.Format("{0},{1},{2},{3},{4},{5}", JRes.hz1, JRes.CharsPointer, JRes.CharsCount, JRes.RefsTablePointer, JRes.ScriptTablePointer, JRes.StartTextPointer) & vbCrLf
         outS = outS & "-----CHARACTER DATA SECTION" & vbCrLf
         Dim arr() As Byte = JRes.CharsArr.ToArray
         For i As Integer = 0 To JRes.CharsCount * 72 - 1 Step 4
@@ -645,7 +645,7 @@ Public Class ScriptTools
         JapTextCounter = 0
 
         Res.hz1 = BitConverter.ToInt32(bytes, 0)
-        Res.hz2 = BitConverter.ToInt32(bytes, 4)
+        Res.CharsPointer = BitConverter.ToInt32(bytes, 4)
         Res.CharsCount = BitConverter.ToInt32(bytes, 8)
         Res.RefsTablePointer = BitConverter.ToInt32(bytes, 12)
         Res.ScriptTablePointer = BitConverter.ToInt32(bytes, 16)
@@ -659,8 +659,8 @@ Public Class ScriptTools
 
         Dim engTxt As New List(Of Integer) 'Для хранения таблицы указателей секции текста  
 
-        ' hz2 is the offset of the character records, CharsCount * 72 bytes in all.
-        For i As Integer = Res.hz2 To Res.CharsCount * 72 + Res.hz2 - 1
+        ' CharsPointer is the offset of the character records, CharsCount * 72 bytes in all.
+        For i As Integer = Res.CharsPointer To Res.CharsCount * 72 + Res.CharsPointer - 1
             Res.CharsArr.Add(bytes(i))
         Next
         'Читаем таблицу ССЫЛОК на текст
@@ -671,13 +671,13 @@ Public Class ScriptTools
         ' 13 00 00, the value is the file offset of a 32-bit text offset. Both words are kept for
         ' every entry so compileData can print the table unchanged.
         For i As Integer = Res.RefsTablePointer To Res.ScriptTablePointer - 1 Step 8
-            Dim hz1 As UInt32 = BitConverter.ToInt32(bytes, i)
+            Dim codeWord As UInt32 = BitConverter.ToInt32(bytes, i)
             Dim txtadr As UInt32 = BitConverter.ToInt32(bytes, i + 4)
             If bytes(i) = &H13 And bytes(i + 1) = &H0 And bytes(i + 2) = &H0 Then
                 engTxt.Add(CInt(txtadr))
                 JapTextCounter += 1
             End If
-            Res.refstable.Add(hz1)
+            Res.refstable.Add(codeWord)
             Res.refstable.Add(txtadr)
         Next
         'Читаем таблицу ссылок на текст в массив указателей (elempointers)

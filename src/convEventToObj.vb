@@ -70,21 +70,21 @@ Public Class convEventToObj
         Next
 
         For objIndx = 0 To NumEvents - 1
-            Dim wow As New Obj3d
+            Dim curEvent As New Obj3d
             Dim cmdOffset As Integer
             cmdOffset = EventOffsets(objIndx)
-            wow.commandNum = BitConverter.ToInt16(fil, cmdOffset)
-            wow.id = BitConverter.ToInt32(fil, cmdOffset + 4)
+            curEvent.commandNum = BitConverter.ToInt16(fil, cmdOffset)
+            curEvent.id = BitConverter.ToInt32(fil, cmdOffset + 4)
             cmdOffset += 8
-            For distrCmd = 0 To wow.commandNum - 1
-                wow.chunksAddr.Add(cmdOffset)
+            For distrCmd = 0 To curEvent.commandNum - 1
+                curEvent.chunksAddr.Add(cmdOffset)
                 ' The second header byte counts 4-byte words. A value of 3 gives a 12-byte chunk.
                 ' The 4-byte header itself is skipped and not copied.
                 Dim chunkSize As Object = fil(cmdOffset + 1) * 4 'CHUNK SIZE 
                 Dim chunk() As Byte = New Byte(chunkSize - 1) {}
                 cmdOffset += 4
                 Array.Copy(fil, cmdOffset, chunk, 0, chunkSize)
-                wow.chunks.Add(chunk)
+                curEvent.chunks.Add(chunk)
                 cmdOffset += chunkSize
                 'chunks can consist one or few polygons. There are triangular and quotes here. The data structure before the embedded texture has a 3-byte excess and their size fluctuates. It all depends on the type of polygon and texture. 
                 'So, so some chunks can contain two textures: when there are two quadrangular polygons - they will be double the twins of coordinates, normals and UV coordinates. The type of the polygon is a byte that comes in the order of 7. 
@@ -106,18 +106,18 @@ Public Class convEventToObj
                     Case Else
                         ' vertNum stays 0 here. The polygon is still added, but it gets no coords,
                         ' emits no face and leaves the OBJ counters unchanged.
-                        Debug.WriteLine("UNKNOWN COMMAND! " & curPoly.command & ". Object " & objIndx & ". ChunkAddr " & wow.chunksAddr.Last & ". ")
+                        Debug.WriteLine("UNKNOWN COMMAND! " & curPoly.command & ". Object " & objIndx & ". ChunkAddr " & curEvent.chunksAddr.Last & ". ")
                 End Select
 
                 'ТЕКСТУРНЫЕ КОДИНАТЫ
                 Select Case curPoly.command
                     Case &H2C, &H2D, &H2E, &H3C, &H3E ' Quadrangular Textured Polygon
                         '#2 make all textures
-                        Dim TEXTREND As Integer
+                        Dim TEXPAGE As Integer
 
                         ' Low 7 bits minus 26 give the page. For example, chunk(22) = &H9C gives
                         ' &H1C = 28, so the page is 2 and U shifts by 256 pixels.
-                        TEXTREND = (chunk(22) And &H7F) - 26
+                        TEXPAGE = (chunk(22) And &H7F) - 26
                         Dim uvu As Integer = 12, uvv As Integer = 20, uvw As Integer = 28, uvh As Integer = 36
 
                         ' These two commands keep their UV pairs at 12, 24, 36 and 48, and their
@@ -126,16 +126,16 @@ Public Class convEventToObj
                             uvv = 16 + 8
                             uvw = 20 + 16
                             uvh = 36 + 12
-                            TEXTREND = (chunk(26) And &H7F) - 26
+                            TEXPAGE = (chunk(26) And &H7F) - 26
                         End If
 
                         ' U is (u - 1 + page * 128) / width. For example, u = 65, page 1 and width
                         ' 256 give (64 + 128) / 256 = 0.75. V is flipped because OBJ puts V = 0 at
                         ' the bottom.
-                        curPoly.textureVertexs.add(New TexCoord With {.X = (chunk(uvu) - 1 + TEXTREND * 128) / trueTextureWidth, .Y = 1.0 - (chunk(uvu + 1) / 256.0)})
-                        curPoly.textureVertexs.add(New TexCoord With {.X = (chunk(uvv) - 1 + TEXTREND * 128) / trueTextureWidth, .Y = 1.0 - (chunk(uvv + 1) / 256.0)})
-                        curPoly.textureVertexs.add(New TexCoord With {.X = (chunk(uvw) - 1 + TEXTREND * 128) / trueTextureWidth, .Y = 1.0 - (chunk(uvw + 1) / 256.0)})
-                        curPoly.textureVertexs.add(New TexCoord With {.X = (chunk(uvh) - 1 + TEXTREND * 128) / trueTextureWidth, .Y = 1.0 - (chunk(uvh + 1) / 256.0)})
+                        curPoly.textureVertexs.add(New TexCoord With {.X = (chunk(uvu) - 1 + TEXPAGE * 128) / trueTextureWidth, .Y = 1.0 - (chunk(uvu + 1) / 256.0)})
+                        curPoly.textureVertexs.add(New TexCoord With {.X = (chunk(uvv) - 1 + TEXPAGE * 128) / trueTextureWidth, .Y = 1.0 - (chunk(uvv + 1) / 256.0)})
+                        curPoly.textureVertexs.add(New TexCoord With {.X = (chunk(uvw) - 1 + TEXPAGE * 128) / trueTextureWidth, .Y = 1.0 - (chunk(uvw + 1) / 256.0)})
+                        curPoly.textureVertexs.add(New TexCoord With {.X = (chunk(uvh) - 1 + TEXPAGE * 128) / trueTextureWidth, .Y = 1.0 - (chunk(uvh + 1) / 256.0)})
                 End Select
 
                 Dim co1, co2, co3, co4 As Coord
@@ -154,10 +154,10 @@ Public Class convEventToObj
                 ElseIf curPoly.vertNum = 3 Then
                     curPoly.coords.AddRange({co1, co2, co3})
                 End If
-                wow.Polys.Add(curPoly)
+                curEvent.Polys.Add(curPoly)
 
             Next
-            Events.Add(wow)
+            Events.Add(curEvent)
         Next
 
 
@@ -187,10 +187,10 @@ Public Class convEventToObj
             coordFiles = New List(Of String)
             faceFiles = New List(Of String)
 
-            Dim hooi As Obj3d
-            hooi = Events(i)
+            Dim curEvent As Obj3d
+            curEvent = Events(i)
 
-            For Each pl In hooi.Polys  'Loops through each chunk. Each chunk consists of one or more polygons.
+            For Each pl In curEvent.Polys  'Loops through each chunk. Each chunk consists of one or more polygons.
 
                 '1Сначала объявляем то что связано с кординатами ПОЛИГОНА
 

@@ -7,7 +7,7 @@ Public Class rleTools
         Dim CurByte As Byte
 
         Dim unrleFile As New List(Of Byte)
-        Dim UNCOMPSIZE = Form1.Read32bitNum(readFile, 4)
+        Dim BLOCKSIZE = Form1.Read32bitNum(readFile, 4)
         Dim RLESIZE = Form1.Read32bitNum(readFile, 8)
         Dim ReadAddress As Int32 = 12
 
@@ -89,7 +89,7 @@ nextreps:
 
             ' Offset 4 holds the block size as the encoders write it, so trailing alignment
             ' padding is never decoded.
-            If ReadAddress >= UNCOMPSIZE Then Return unrleFile
+            If ReadAddress >= BLOCKSIZE Then Return unrleFile
 
         End While
 
@@ -97,8 +97,8 @@ nextreps:
 
     Public Function Unrle2(ByRef readFile() As Byte)
         Dim unrleFile As New List(Of Byte)
-        Dim UNCOMPSIZE = Form1.Read32bitNum(readFile, 4)
-        Dim RLESIZE = UNCOMPSIZE
+        Dim BLOCKSIZE = Form1.Read32bitNum(readFile, 4)
+        Dim RLESIZE = BLOCKSIZE
         Dim ReadAddress As Int32 = 12
 
         If readFile(0) = 2 Then
@@ -120,7 +120,7 @@ nextreps:
                     RepeatCOUNT = 1
                 End If
             Else
-                If ReadAddress >= UNCOMPSIZE Then Return unrleFile
+                If ReadAddress >= BLOCKSIZE Then Return unrleFile
                 RLESIZE -= 1
                 If RLESIZE = 0 Then
                     Form1.readerror = True
@@ -154,7 +154,7 @@ nextreps:
             End If
 
             RepeatCOUNT = 0
-            If ReadAddress >= UNCOMPSIZE Then Return unrleFile
+            If ReadAddress >= BLOCKSIZE Then Return unrleFile
 
         End While
     End Function
@@ -199,14 +199,14 @@ nextreps:
     End Sub
 
 
-    Public Function decodeRLEnew(ByRef filetoRLE() As Byte, ByRef curFile As rleFile)
+    Public Function encodeRLEnew(ByRef filetoRLE() As Byte, ByRef curFile As rleFile)
         Dim reddytime As Double = DateAndTime.Timer
 
         Dim file1 As List(Of Byte) = filetoRLE.ToList      'bytes to RLE
         Dim rleFile As New List(Of Byte)      'rle file init
 
         rleFile.Add(curFile.Type)
-        ' Byte 1 is 2 here, 1 in decodeRLE2images and 0 in MakeUncompressedImage.
+        ' Byte 1 is 2 here, 1 in encodeRLE2images and 0 in MakeUncompressedImage.
         rleFile.Add(2)
         rleFile.Add(BitConverter.GetBytes(curFile.ID)(0))   'id
         rleFile.Add(BitConverter.GetBytes(curFile.ID)(1))   'id
@@ -346,7 +346,7 @@ nextreps:
         Return rleFile
     End Function
 
-    Public Function decodeRLE2images(ByRef filetoRLE() As Byte, ByRef curFile As rleFile)
+    Public Function encodeRLE2images(ByRef filetoRLE() As Byte, ByRef curFile As rleFile)
         Dim reddytime As Double = DateAndTime.Timer
 
         Dim file1 As List(Of Byte) = filetoRLE.ToList      'bytes to RLE
@@ -565,15 +565,15 @@ nextreps:
 
     Public Function UnrleNocompr(ByRef readFile() As Byte)
         Dim unrleFile As New List(Of Byte)
-        Dim UNCOMPSIZE = Form1.Read32bitNum(readFile, 4)
+        Dim BLOCKSIZE = Form1.Read32bitNum(readFile, 4)
         If readFile(0) = 2 Then
             ' The copy runs up to the size at offset 4, exclusive. Type 2 skips a 16-byte header;
             ' other types skip 8 bytes.
-            For i = 16 To UNCOMPSIZE - 1
+            For i = 16 To BLOCKSIZE - 1
                 unrleFile.Add(readFile(i))
             Next
         Else
-            For i = 8 To UNCOMPSIZE - 1
+            For i = 8 To BLOCKSIZE - 1
                 unrleFile.Add(readFile(i))
             Next
         End If

@@ -1,8 +1,8 @@
 ''' <summary>The game's script resources, as ScriptTools.ParseResource reads them.</summary>
 Public Module Scripts
     ''' <summary>
-    ''' A header (hz1, hz2 = 24, one 72-byte character record, the offsets of the reference table,
-    ''' the script table and the text), a text reference (13 00 00 00, place) for each dialog, the
+    ''' A header (hz1, CharsPointer = 24, one 72-byte character record, the offsets of the reference
+    ''' table, the script table and the text), a text reference (13 00 00 00, place) for each dialog, the
     ''' script table holding the dialogs' text offsets, then the text.
     ''' </summary>
     Public Function Resource(text As Byte(), ParamArray dialogStarts() As Integer) As Byte()
