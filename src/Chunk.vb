@@ -1,7 +1,7 @@
 Public Class pngImage
     Public MagicWord = New Integer() {&H89, &H50, &H4E, &H47, &HD, &HA, &H1A, &HA}
     Public Width As Integer
-    Public Heigth As Integer
+    Public Height As Integer
     Public bit As Byte
     Public colors As Integer '1 color - 3 bytes
     Public Palette = New List(Of Byte)
@@ -99,7 +99,7 @@ Public Class pngImage
             End If
         End If
 
-        Heigth = pic.h
+        Height = pic.h
         GeneratePngChunks(pic, clut)
 
         Return GenerateFile()
@@ -108,7 +108,7 @@ Public Class pngImage
     Public Sub GeneratePngChunks(ByRef pic As rleFile, ByRef clut As rleFile)
         Dim tmpChunk = New Chunk With {.Type = "IHDR", .Size = 13}
         tmpChunk.Data.AddRange(BitConverter.GetBytes(Width).Reverse())
-        tmpChunk.Data.AddRange(BitConverter.GetBytes(Heigth).Reverse())
+        tmpChunk.Data.AddRange(BitConverter.GetBytes(Height).Reverse())
         If form1.CurrentImgMode = 16 Then
             tmpChunk.Data.Add(8)
             tmpChunk.Data.Add(2)
@@ -164,7 +164,7 @@ Public Class pngImage
         Else
             Select Case If(form1.Force4bit.Checked, 16, clut.w)
                 Case 16
-                    For j = 0 To Heigth - 1
+                    For j = 0 To Height - 1
                         imgData.Add(0)
                         ' Each source byte gives two pixels, low nibble first, and each is written
                         ' as a whole byte to match bit depth 8 in IHDR.
@@ -177,7 +177,7 @@ Public Class pngImage
                         Next
                     Next
                 Case 256
-                    For j = 0 To Heigth - 1
+                    For j = 0 To Height - 1
                         imgData.Add(0)
                         For i = 0 To Width - 1
                             Dim v = toZip(j * Width + i)
@@ -290,7 +290,7 @@ Public Class pngImage
         'Читаем заголовок
         Dim tmpDat As List(Of Byte) = GetChunk("IHDR").Data
         Width = Read32bitNumBE(tmpDat, 0)
-        Heigth = Read32bitNumBE(tmpDat, 4)
+        Height = Read32bitNumBE(tmpDat, 4)
         Dim paletteChunk As Chunk = GetChunk("PLTE")
         If form1.imp4bit.Checked Then
             bit = 4
@@ -314,7 +314,7 @@ Public Class pngImage
 
         ' Starting at 1 skips the first row's filter byte.
         Dim i = 1
-        If bit = 4 Or bit = 8 Then UnfilterNew(imgData, Width, Heigth)
+        If bit = 4 Or bit = 8 Then UnfilterNew(imgData, Width, Height)
         Do
             Select Case bit
                 Case 4
@@ -327,7 +327,7 @@ Public Class pngImage
                     retDat.Add(p1)
                     Y += 2
                 Case 8
-                    If X = Heigth Then Exit Do
+                    If X = Height Then Exit Do
                     retDat.Add(imgData(i))
                     Y += 1
                 Case 16
@@ -346,7 +346,7 @@ Public Class pngImage
                 X += 1
                 i += 1
             End If
-            If X >= Heigth Then Exit Do
+            If X >= Height Then Exit Do
             i += 1
         Loop
         Return retDat
@@ -367,7 +367,7 @@ Public Class pngImage
     ''' Undoes row filters in place, one byte per pixel, so "left" is simply the previous byte. Each
     ''' row is a filter byte followed by Width bytes.
     ''' </summary>
-    Public Sub UnfilterNew(ByRef imgData As List(Of Byte), Width As Integer, Heigth As Integer)
+    Public Sub UnfilterNew(ByRef imgData As List(Of Byte), Width As Integer, Height As Integer)
         Dim Y As Integer = 0
         Dim x As Integer = 0
         Dim ft As Integer = imgData(0) 'filtertype
@@ -450,7 +450,7 @@ Public Class pngImage
             ' over it here.
             If ft <> 4 Then i = i + Width
             Y += 1
-            If i >= (imgData.Count - 1) Or Y = Heigth Then Exit While
+            If i >= (imgData.Count - 1) Or Y = Height Then Exit While
             ft = imgData(i)
             i += 1
             Debug.WriteLine("Y=" + Y.ToString + "FLT=" + ft.ToString)

@@ -45,11 +45,11 @@ Public Class DungeonEditor
         Dim rleIO As New rleTools
 
 
-        Form1.DeconstructFile(isoIO.getCDfile(Form1.UserPath.Text, files1(ID.Text).Sector, files1(ID.Text).Sizw).ToArray())
+        Form1.DeconstructFile(isoIO.getCDfile(Form1.UserPath.Text, files1(ID.Text).Sector, files1(ID.Text).Size).ToArray())
         CurFile = Form1.binFile(0)
         CurFileUnrle = rleIO.Unrle(CurFile.Bytes).ToArray()
 
-        Form1.DeconstructFile(isoIO.getCDfile(Form1.EngISOPath.Text, files2(ID.Text).Sector, files2(ID.Text).Sizw).ToArray())
+        Form1.DeconstructFile(isoIO.getCDfile(Form1.EngISOPath.Text, files2(ID.Text).Sector, files2(ID.Text).Size).ToArray())
         EngFile = Form1.binFile(0)
         EngFileUnrle = rleIO.Unrle(EngFile.Bytes).ToArray()
 
@@ -149,7 +149,7 @@ Public Class DungeonEditor
 
         ' Loading the English record replaced Form1.binFile, so the user record is read again
         ' before repacking.
-        Form1.DeconstructFile(isoIO.getCDfile(Form1.UserPath.Text, files1(ID.Text).Sector, files1(ID.Text).Sizw).ToArray())
+        Form1.DeconstructFile(isoIO.getCDfile(Form1.UserPath.Text, files1(ID.Text).Sector, files1(ID.Text).Size).ToArray())
         Dim flUnr As rleFile = Form1.binFile(0)
 
         Dim sizeB As Integer = flUnr.Bytes.Count
@@ -176,10 +176,10 @@ Public Class DungeonEditor
             Next
         End If
 
-        Dim maxSize As Integer = files1(ID.Text).Sizw
+        Dim maxSize As Integer = files1(ID.Text).Size
         ' The pack is written only if it fits the original size, so following data on the image is
         ' not overwritten.
-        If fullFileTxt.Count <= files1(ID.Text).Sizw Then
+        If fullFileTxt.Count <= files1(ID.Text).Size Then
             isoIO.saveCDfile(Form1.UserPath.Text, files1(ID.Text).Sector, fullFileTxt.Count, fullFileTxt.ToArray)
             MsgBox("Succesfully Saved!" +
                    vbCrLf + "Bofore: " + sizeB.ToString +

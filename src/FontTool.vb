@@ -207,7 +207,7 @@ End Class
 Public Class fileInfo
     Public FileID As Integer
     Public Sector As Integer
-    Public Sizw As Integer
+    Public Size As Integer
     Public Data As List(Of Byte)
 
 End Class
@@ -288,7 +288,7 @@ Public Class ISOTools
         Dim bye As New List(Of Byte)
         For Each fi As fileInfo In fileInf
             bye.AddRange(BitConverter.GetBytes(fi.Sector).ToList)
-            bye.AddRange(BitConverter.GetBytes(fi.Sizw).ToList)
+            bye.AddRange(BitConverter.GetBytes(fi.Size).ToList)
 
 
         Next
@@ -303,7 +303,7 @@ Public Class ISOTools
         Dim F As New List(Of fileInfo)
         Dim byt() As Byte = getCDfile(ISOname, 23, 9152).ToArray
         For i As Integer = 0 To 1143
-            F.Add(New fileInfo With {.FileID = i, .Sector = Form1.Read32bitNum(byt, i * 8), .Sizw = Form1.Read32bitNum(byt, (i * 8) + 4)})
+            F.Add(New fileInfo With {.FileID = i, .Sector = Form1.Read32bitNum(byt, i * 8), .Size = Form1.Read32bitNum(byt, (i * 8) + 4)})
         Next
 
         Return F
@@ -312,7 +312,7 @@ Public Class ISOTools
         ' Every file is read before any is written, so a moved file cannot overwrite one still
         ' unread.
         For i As Integer = StartFile To fileInf.Count - 1
-            fileInf(i).Data = getCDfile(ISOname, fileInf(i).Sector, fileInf(i).Sizw)
+            fileInf(i).Data = getCDfile(ISOname, fileInf(i).Sector, fileInf(i).Size)
         Next
         For i As Integer = StartFile To fileInf.Count - 1
             fileInf(i).Sector += BySectors

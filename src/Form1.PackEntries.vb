@@ -463,16 +463,16 @@ ImgMod:
         files1 = iso.makeFileList(filnam)
 
         For Each item In files1
-            CDFileList.Items.Add(files1.IndexOf(item).ToString("D4") & " Sec: " & item.Sector & " Size: " & item.Sizw & "b.")
+            CDFileList.Items.Add(files1.IndexOf(item).ToString("D4") & " Sec: " & item.Sector & " Size: " & item.Size & "b.")
         Next
         Dim lastSector As fileInfo = GetLastSector()
 
         ' Sectors are 2352 raw bytes. The free space is the image length minus the byte where the
         ' last file ends.
-        Dim lastEmpt As Long = FileLen(filnam) - (lastSector.Sector * 2352 + lastSector.Sizw)
+        Dim lastEmpt As Long = FileLen(filnam) - (lastSector.Sector * 2352 + lastSector.Size)
         ' File size over 2048 user bytes per sector gives the sector count. For example, Sector
         ' 1000 with 4096 bytes shows 1002.
-        LastSectorLbl.Text = "Last Sector: " & lastSector.Sector + (lastSector.Sizw / 2048)
+        LastSectorLbl.Text = "Last Sector: " & lastSector.Sector + (lastSector.Size / 2048)
         CDFreeSpaceLabel.Text = Math.Round(lastEmpt / 1024) & " Kbytes /  " & Math.Round(lastEmpt / 2352) & " sectors"
     End Sub
     Private Sub CDFileList_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CDFileList.SelectedIndexChanged
@@ -482,7 +482,7 @@ ImgMod:
         ' take its first 4 characters as the file prefix.
         FilnamLabel.Text = CDFileList.SelectedItem.ToString
         Dim iso As New ISOTools
-        Dim selFile = iso.getCDfile(filnam, files1.Item(CDFileList.SelectedIndex).Sector, files1.Item(CDFileList.SelectedIndex).Sizw)
+        Dim selFile = iso.getCDfile(filnam, files1.Item(CDFileList.SelectedIndex).Sector, files1.Item(CDFileList.SelectedIndex).Size)
         importSector.Text = files1.Item(CDFileList.SelectedIndex).Sector
         DeconstructFile(selFile.ToArray)
         ShowFileSectors(binFile)
@@ -502,7 +502,7 @@ ImgMod:
         If CDFileList.SelectedIndex = -1 Then Exit Sub
 
         Dim iso As New ISOTools
-        Dim selFile = iso.getCDfile(getFilnam(), files1.Item(CDFileList.SelectedIndex).Sector, files1.Item(CDFileList.SelectedIndex).Sizw)
+        Dim selFile = iso.getCDfile(getFilnam(), files1.Item(CDFileList.SelectedIndex).Sector, files1.Item(CDFileList.SelectedIndex).Size)
 
         If SaveFileDialog1.ShowDialog <> DialogResult.OK Then
             Return

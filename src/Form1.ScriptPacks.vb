@@ -58,7 +58,7 @@ Partial Public Class Form1
         Dim filnam = getFilnam()
         Dim rletool As New rleTools
         For fileNum As Integer = 181 To 577
-            Dim objArray = file.getCDfile(filnam, files1(fileNum).Sector, files1(fileNum).Sizw)
+            Dim objArray = file.getCDfile(filnam, files1(fileNum).Sector, files1(fileNum).Size)
             Dim NEED_FILE As Integer = files_eng_txt.FindIndex(Function(x) IO.Path.GetFileName(x).Contains(fileNum.ToString("D3")))
             If NEED_FILE = -1 Then
                 My.Computer.FileSystem.WriteAllBytes(folder & fileNum.ToString("D4") & "_orig.bin", objArray.ToArray, False)
@@ -158,7 +158,7 @@ Partial Public Class Form1
             file.saveCDfile(filnam, CurrentSector, UBound(file_bytes) + 1, (file_bytes))
             ' These updates are what UpdateFileListTable writes back, so they must follow each
             ' saveCDfile.
-            files1(i).Sizw = UBound(file_bytes) + 1
+            files1(i).Size = UBound(file_bytes) + 1
             files1(i).Sector = CurrentSector
             CurrentSector = CurrentSector + fileSector
 
@@ -179,7 +179,7 @@ Partial Public Class Form1
         Dim filnam = getFilnam()
         Dim rletool As New rleTools
         For fileNum As Integer = 1112 To 1117
-            Dim objArray = file.getCDfile(filnam, files1(fileNum).Sector, files1(fileNum).Sizw)
+            Dim objArray = file.getCDfile(filnam, files1(fileNum).Sector, files1(fileNum).Size)
             Dim NEED_FILE As Integer = files_eng_txt.FindIndex(Function(x) IO.Path.GetFileName(x).Contains(fileNum.ToString("D4")))
             If NEED_FILE = -1 Then
                 My.Computer.FileSystem.WriteAllBytes(folder & fileNum.ToString("D4") & "_orig.bin", objArray.ToArray, False)
@@ -280,34 +280,34 @@ Partial Public Class Form1
 
     Private Sub ExportDUNGScripts_Click(sender As Object, e As EventArgs) Handles ExportDUNGScripts.Click
         Dim DungScriptsUSA As New List(Of PointerAndSize)
-        DungScriptsUSA.Add(New PointerAndSize With {.Addr = 107704, .Sizw = 232})
-        DungScriptsUSA.Add(New PointerAndSize With {.Addr = 107936, .Sizw = 232})
-        DungScriptsUSA.Add(New PointerAndSize With {.Addr = 108164, .Sizw = 352})
-        DungScriptsUSA.Add(New PointerAndSize With {.Addr = 108516, .Sizw = 356})
-        DungScriptsUSA.Add(New PointerAndSize With {.Addr = 108872, .Sizw = 352})
-        DungScriptsUSA.Add(New PointerAndSize With {.Addr = 109224, .Sizw = 356})
-        DungScriptsUSA.Add(New PointerAndSize With {.Addr = 109580, .Sizw = 352})
-        DungScriptsUSA.Add(New PointerAndSize With {.Addr = 109932, .Sizw = 356})
-        DungScriptsUSA.Add(New PointerAndSize With {.Addr = 110288, .Sizw = 324})
-        DungScriptsUSA.Add(New PointerAndSize With {.Addr = 110612, .Sizw = 336})
-        DungScriptsUSA.Add(New PointerAndSize With {.Addr = 112592, .Sizw = 244})
-        DungScriptsUSA.Add(New PointerAndSize With {.Addr = 112836, .Sizw = 244})
+        DungScriptsUSA.Add(New PointerAndSize With {.Addr = 107704, .Size = 232})
+        DungScriptsUSA.Add(New PointerAndSize With {.Addr = 107936, .Size = 232})
+        DungScriptsUSA.Add(New PointerAndSize With {.Addr = 108164, .Size = 352})
+        DungScriptsUSA.Add(New PointerAndSize With {.Addr = 108516, .Size = 356})
+        DungScriptsUSA.Add(New PointerAndSize With {.Addr = 108872, .Size = 352})
+        DungScriptsUSA.Add(New PointerAndSize With {.Addr = 109224, .Size = 356})
+        DungScriptsUSA.Add(New PointerAndSize With {.Addr = 109580, .Size = 352})
+        DungScriptsUSA.Add(New PointerAndSize With {.Addr = 109932, .Size = 356})
+        DungScriptsUSA.Add(New PointerAndSize With {.Addr = 110288, .Size = 324})
+        DungScriptsUSA.Add(New PointerAndSize With {.Addr = 110612, .Size = 336})
+        DungScriptsUSA.Add(New PointerAndSize With {.Addr = 112592, .Size = 244})
+        DungScriptsUSA.Add(New PointerAndSize With {.Addr = 112836, .Size = 244})
         Dim file As New ISOTools
         Dim parse As New ScriptTools
         ' This replaces any file lists already loaded with fresh ones from both images.
         files1 = file.makeFileList(UserPath.Text)
         files2 = file.makeFileList(EngISOPath.Text)
-        Dim filer = file.getCDfile(UserPath.Text, files1(92).Sector, files1(92).Sizw).ToArray
-        Dim filerE = file.getCDfile(EngISOPath.Text, files2(92).Sector, files2(92).Sizw).ToArray
+        Dim filer = file.getCDfile(UserPath.Text, files1(92).Sector, files1(92).Size).ToArray
+        Dim filerE = file.getCDfile(EngISOPath.Text, files2(92).Sector, files2(92).Size).ToArray
         Dim parsedFile As New ScriptFile
         Dim parsedFileE As New ScriptFile
         For Each item As PointerAndSize In DungScriptsUSA
-            Dim extractedfile(item.Sizw - 1) As Byte
-            Dim extractedfileE(item.Sizw - 1) As Byte
+            Dim extractedfile(item.Size - 1) As Byte
+            Dim extractedfileE(item.Size - 1) As Byte
             ' The same offset and size are used in both images, so file 92 must have the same
             ' layout in each. Array.Copy throws if a range runs past the end.
-            Array.Copy(filer, item.Addr, extractedfile, 0, item.Sizw)
-            Array.Copy(filerE, item.Addr, extractedfileE, 0, item.Sizw)
+            Array.Copy(filer, item.Addr, extractedfile, 0, item.Size)
+            Array.Copy(filerE, item.Addr, extractedfileE, 0, item.Size)
 
             parse.ParseResource(extractedfile, parsedFile)
             parse.ParseText(parsedFile, False)

@@ -10,8 +10,8 @@ Partial Public Class Form1
     Public Sub Update0073SummonScriptTable(ByRef addr As List(Of Integer))
 
         Dim cdt As New ISOTools
-        Dim file1 = cdt.getCDfile(UserPath.Text, files1(73).Sector, files1(73).Sizw)
-        Dim file2 = cdt.getCDfile(UserPath.Text, files1(74).Sector, files1(74).Sizw)
+        Dim file1 = cdt.getCDfile(UserPath.Text, files1(73).Sector, files1(73).Size)
+        Dim file2 = cdt.getCDfile(UserPath.Text, files1(74).Sector, files1(74).Size)
         'THIS Table Lists Scripts Chains Index 32770
         Dim ityp As Integer = 0
         For i = 0 To 149
@@ -50,17 +50,17 @@ Partial Public Class Form1
             file2(rep + 7) = 0
 
         Next
-        cdt.saveCDfile(UserPath.Text, files1(73).Sector, files1(73).Sizw, file1.ToArray)
-        cdt.saveCDfile(UserPath.Text, files1(74).Sector, files1(74).Sizw, file2.ToArray)
+        cdt.saveCDfile(UserPath.Text, files1(73).Sector, files1(73).Size, file1.ToArray)
+        cdt.saveCDfile(UserPath.Text, files1(74).Sector, files1(74).Size, file2.ToArray)
     End Sub
 
     ''' <summary>
     ''' Overwrites one 8-byte entry per binFile item, starting at offset inside the given file. addr
     ''' needs as many items as binFile.
     ''' </summary>
-    Public Sub MakePointersTable(ByRef addr As List(Of Integer), Sector As Integer, Sizw As Integer, offset As Integer)
+    Public Sub MakePointersTable(ByRef addr As List(Of Integer), Sector As Integer, Size As Integer, offset As Integer)
         Dim cdt As New ISOTools
-        Dim f1 = cdt.getCDfile(UserPath.Text, Sector, Sizw)
+        Dim f1 = cdt.getCDfile(UserPath.Text, Sector, Size)
         For i = 0 To binFile.Count - 1
             Dim off As Integer = (i * 8) + offset
             Dim sc As Short = addr(i) \ 2048
@@ -80,7 +80,7 @@ Partial Public Class Form1
             f1(off + 7) = BitConverter.GetBytes(vv)(3)
 
         Next
-        cdt.saveCDfile(UserPath.Text, Sector, Sizw, f1.ToArray)
+        cdt.saveCDfile(UserPath.Text, Sector, Size, f1.ToArray)
     End Sub
 
 
@@ -130,17 +130,17 @@ Partial Public Class Form1
         ' Rounds up to whole sectors, so 5000 bytes needs 3 sectors.
         Dim execsize As Integer = (finalPack.Count \ 2048)
         If (finalPack.Count Mod 2048 > 0) Then execsize += 1
-        Dim currenctsec As Integer = importSector.Text
+        Dim currentSec As Integer = importSector.Text
         ' The free space is the distance to that file's start sector. With no file after the
         ' target, nothing is overwritten.
         If indx = -1 Then Return True
         Dim NextSec As Integer = fls(indx).Sector
 
 #Disable Warning BC42016
-        If execsize + currenctsec > NextSec Then
+        If execsize + currentSec > NextSec Then
 #Enable Warning BC42016
             Dim mb As MsgBoxResult = MsgBox("File is Overriding Next FILE sectors in ISO! " & vbNewLine &
-                                            execsize & "sects > " & NextSec - currenctsec & " Free sectors" & vbNewLine &
+                                            execsize & "sects > " & NextSec - currentSec & " Free sectors" & vbNewLine &
                                             "Want to save to .bin?", MsgBoxStyle.YesNo)
             If (mb = MsgBoxResult.No) Then Return False
             If (SaveFileDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK) Then Return False
@@ -171,7 +171,7 @@ Partial Public Class Form1
         Dim cds As New ISOTools
         cds.saveCDfile(UserPath.Text, CInt(importSector.Text), bytz.Count, bytz.ToArray)
         If (UpdateSizeTable.Checked = True) Then
-            files1(CDFileList.SelectedIndex).Sizw = bytz.Count
+            files1(CDFileList.SelectedIndex).Size = bytz.Count
             files1(CDFileList.SelectedIndex).Sector = CInt(importSector.Text)
             cds.UpdateFileListTable(UserPath.Text, files1)
         End If
@@ -183,7 +183,7 @@ Partial Public Class Form1
         Dim lf As fileInfo = GetLastSector()
         ' Proposes a start about 10 sectors past the end of the highest-placed file. For example,
         ' sector 270000 with size 5000 gives 270012.
-        importSector.Text = lf.Sector + (lf.Sizw \ 2048) + 10
+        importSector.Text = lf.Sector + (lf.Size \ 2048) + 10
     End Sub
 
     Public Function GetLastSector()
@@ -212,7 +212,7 @@ Partial Public Class Form1
             Dim SavePath As String = ExportBinPath.Text & "0" & i & "_08_0_8" & vbz
             Dim outp As Byte() = New Byte(0) {}
 
-            Dim file1 = iso.getCDfile(rpath, files1(i).Sector, files1(i).Sizw)
+            Dim file1 = iso.getCDfile(rpath, files1(i).Sector, files1(i).Size)
 
             DeconstructFile(file1.ToArray)
             ' Only entry 8 of each file is exported, so DeconstructFile must leave at least 9
@@ -239,8 +239,8 @@ Partial Public Class Form1
         Next
         sortedItm.Sort(Function(x, y) x.Sector.CompareTo(y.Sector))
         For Each it In sortedItm
-            Dim Secs As Integer = it.Sizw \ 2048
-            If (it.Sizw Mod 2048) > 0 Then Secs += 1
+            Dim Secs As Integer = it.Size \ 2048
+            If (it.Size Mod 2048) > 0 Then Secs += 1
             SortedFileList.Items.Add(it.FileID.ToString("D4") & " Sec: " & it.Sector & " - " & it.Sector + Secs & " (" & Secs & ")")
         Next
     End Sub
@@ -374,27 +374,27 @@ Partial Public Class Form1
         Select Case CDFileList.SelectedIndex
             Case 1123
                 'Srv_SAP.bin - Default offset for Saplings images
-                MakePointersTable(ptrsTbl, files1(1123 + 0 - 4).Sector, files1(1123 + 0 - 4).Sizw, &HDBDC)
+                MakePointersTable(ptrsTbl, files1(1123 + 0 - 4).Sector, files1(1123 + 0 - 4).Size, &HDBDC)
             Case 1081
                 'Reploid Portraits
-                MakePointersTable(ptrsTbl, files1(1081 + 0 - 1).Sector, files1(1081 + 0 - 1).Sizw, &H3D20)
+                MakePointersTable(ptrsTbl, files1(1081 + 0 - 1).Sector, files1(1081 + 0 - 1).Size, &H3D20)
             Case 1138
                 'pre-attack
-                MakePointersTable(ptrsTbl, files1(1138 + 0 - 7).Sector, files1(1138 + 0 - 7).Sizw, &H95C4)
+                MakePointersTable(ptrsTbl, files1(1138 + 0 - 7).Sector, files1(1138 + 0 - 7).Size, &H95C4)
             Case 1137
                 'Attack counter
-                MakePointersTable(ptrsTbl, files1(1137 + 0 - 7).Sector, files1(1137 + 0 - 7).Sizw, &H6184)
+                MakePointersTable(ptrsTbl, files1(1137 + 0 - 7).Sector, files1(1137 + 0 - 7).Size, &H6184)
             Case 1136
                 'post-attack
-                MakePointersTable(ptrsTbl, files1(1136 + 0 - 7).Sector, files1(1136 + 0 - 7).Sizw, &HC060)
+                MakePointersTable(ptrsTbl, files1(1136 + 0 - 7).Sector, files1(1136 + 0 - 7).Size, &HC060)
             Case 1135
                 'Talk selecta
-                MakePointersTable(ptrsTbl, files1(1135 + 0 - 7).Sector, files1(1135 + 0 - 7).Sizw, &H6908)
+                MakePointersTable(ptrsTbl, files1(1135 + 0 - 7).Sector, files1(1135 + 0 - 7).Size, &H6908)
         End Select
 
         Dim cds As New ISOTools
         cds.saveCDfile(UserPath.Text, CInt(importSector.Text), imgResult.Count, imgResult.ToArray)
-        files1(CDFileList.SelectedIndex).Sizw = imgResult.Count
+        files1(CDFileList.SelectedIndex).Size = imgResult.Count
         files1(CDFileList.SelectedIndex).Sector = CInt(importSector.Text)
         ' Sizes and sectors in the file list are updated only after the data is written.
         cds.UpdateFileListTable(UserPath.Text, files1)
@@ -408,7 +408,7 @@ Partial Public Class Form1
     Private Sub TitlesLoad_Click(sender As Object, e As EventArgs) Handles TitlesLoad.Click
         Dim iso As New ISOTools
         ' Reads the title strings from file 1126, starting at &H35EC.
-        Dim d = iso.getCDfile(UserPath.Text, files1(1126).Sector, files1(1126).Sizw)
+        Dim d = iso.getCDfile(UserPath.Text, files1(1126).Sector, files1(1126).Size)
         Dim t As Integer = &H35EC
         Dim happym As Integer = &H3F7D
         TGrid.Rows.Clear()

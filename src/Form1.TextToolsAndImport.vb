@@ -41,18 +41,18 @@ Partial Public Class Form1
         'City 6.00 7.00
         offsets.AddRange({&H2320, &H2321, &H2322, &H2323, &H2328, &H2360})
         newbytes.AddRange({&H0, &H0, &H0, &H0, &H40, &H5})
-        PatchFile(offsets, newbytes, files1(1119).Sector, files1(1119).Sizw)
+        PatchFile(offsets, newbytes, files1(1119).Sector, files1(1119).Size)
     End Sub
     Private Sub PatchFile(offsets As List(Of Integer), ByRef bytes As List(Of Byte),
-                          Sector As Integer, Sizw As Integer)
+                          Sector As Integer, Size As Integer)
         ' offsets and bytes are paired by index, so bytes needs at least offsets.Count items. The
         ' CD file is rewritten at the same sector and size.
         Dim iso As New ISOTools
-        Dim CDFile = iso.getCDfile(getFilnam, Sector, Sizw)
+        Dim CDFile = iso.getCDfile(getFilnam, Sector, Size)
         For p = 0 To offsets.Count - 1
             CDFile(offsets(p)) = bytes(p)
         Next
-        iso.saveCDfile(getFilnam, Sector, Sizw, CDFile.ToArray)
+        iso.saveCDfile(getFilnam, Sector, Size, CDFile.ToArray)
         MsgBox("Patched! " & bytes.Count & " bytes!")
     End Sub
 #End Region
@@ -340,7 +340,7 @@ Partial Public Class Form1
                 If binFile.Count <> 153 Then MsgBox("WRONG0004 FILE!!! (files count not 152)") : Exit Sub
                 Update0004ScriptTable()
             Case 90
-                MakePointersTable(listAddr, files1(92).Sector, files1(92).Sizw, 104592)
+                MakePointersTable(listAddr, files1(92).Sector, files1(92).Size, 104592)
             Case 77
                 If binFile.Count <> 150 Then MsgBox("WRONG 0077 FILE!!! (files count not 150)") : Exit Sub
                 Update0073SummonScriptTable(listAddr)
@@ -363,7 +363,7 @@ Partial Public Class Form1
 
         ' The in-memory list entry is changed first so that the table rewrite records the new
         ' sector and size.
-        files1(CDFileList.SelectedIndex).Sizw = array.Count
+        files1(CDFileList.SelectedIndex).Size = array.Count
         files1(CDFileList.SelectedIndex).Sector = importSector.Text
         iso.UpdateFileListTable(UserPath.Text, files1)
 
@@ -374,7 +374,7 @@ Partial Public Class Form1
     Public Sub UpdateBattleContactFileTable(ByRef addr As List(Of Integer))
 
         Dim iso As New ISOTools
-        Dim CDFile = iso.getCDfile(UserPath.Text, files1(1).Sector, files1(1).Sizw)
+        Dim CDFile = iso.getCDfile(UserPath.Text, files1(1).Sector, files1(1).Size)
         Dim startup As Integer = &H62720
         For F As Integer = 0 To addr.Count - 1
             ' Entries are 8 bytes each, starting at &H62720 inside CD file 1. Entry F sits at
@@ -402,12 +402,12 @@ Partial Public Class Form1
             End If
         Next
 
-        iso.saveCDfile(UserPath.Text, files1(1).Sector, files1(1).Sizw, CDFile.ToArray)
+        iso.saveCDfile(UserPath.Text, files1(1).Sector, files1(1).Size, CDFile.ToArray)
     End Sub
     Public Sub Update0004ScriptTable()
 
         Dim iso As New ISOTools
-        Dim CDFile = iso.getCDfile(UserPath.Text, files1(1).Sector, files1(1).Sizw)
+        Dim CDFile = iso.getCDfile(UserPath.Text, files1(1).Sector, files1(1).Size)
         Dim sumSize As Integer = 0
         Dim BS As Integer = 0 'binfile segment
         ' 51 entries of 8 bytes from &H60C9C, each covering three consecutive inner files. This
@@ -429,6 +429,6 @@ Partial Public Class Form1
             BS += 1
         Loop Until BS > 50
 
-        iso.saveCDfile(UserPath.Text, files1(1).Sector, files1(1).Sizw, CDFile.ToArray)
+        iso.saveCDfile(UserPath.Text, files1(1).Sector, files1(1).Size, CDFile.ToArray)
     End Sub
 End Class

@@ -7,7 +7,7 @@ Partial Public Class Form1
 
     Private Sub SaveTitles_Click(sender As Object, e As EventArgs) Handles SaveTitles.Click
         Dim ISOTools As New ISOTools
-        Dim ms = ISOTools.getCDfile(UserPath.Text, files1(1126).Sector, files1(1126).Sizw)
+        Dim ms = ISOTools.getCDfile(UserPath.Text, files1(1126).Sector, files1(1126).Size)
         Dim ST As New ScriptTools
         '1. Get Text Offsets
         Dim textStart = &H35EC
@@ -61,7 +61,7 @@ Partial Public Class Form1
             ms(&H335D + i * 4) = BitConverter.GetBytes(offsetlist(i))(1)
         Next
 
-        ISOTools.saveCDfile(UserPath.Text, files1(1126).Sector, files1(1126).Sizw, ms.Toarray)
+        ISOTools.saveCDfile(UserPath.Text, files1(1126).Sector, files1(1126).Size, ms.Toarray)
 
     End Sub
 
@@ -116,17 +116,17 @@ Partial Public Class Form1
             End If
             ' For 5000 bytes in 2048-byte sectors: sz = 3 and byteplus is " + 904", so the size
             ' column shows "4096 + 904b".
-            Dim sz As Integer = f.Sizw \ datasize
+            Dim sz As Integer = f.Size \ datasize
             Dim byteplus As String = ""
-            If (f.Sizw) Mod (datasize) > 0 Then
+            If (f.Size) Mod (datasize) > 0 Then
                 sz = sz + 1
-                If sz > 1 Then byteplus = " + " & CStr((f.Sizw) Mod (datasize))
+                If sz > 1 Then byteplus = " + " & CStr((f.Size) Mod (datasize))
             End If
             Dim rowcount As Integer = CDGrid.Rows.Count
             Dim sec As Integer = 0
             ' Counts the free sectors between this file's end and the next file's start.
             If rowcount < 1143 Then sec = files2(rowcount + 1).Sector - f.Sector - sz
-            Dim fsz As Integer = f.Sizw
+            Dim fsz As Integer = f.Size
             If sz > 1 Then
                 fsz = sz * datasize
                 If byteplus <> "" Then fsz = fsz - datasize
@@ -159,7 +159,7 @@ Partial Public Class Form1
         ' Every file is read before any is written, so moving one file cannot overwrite one still
         ' unread.
         For i = st To en
-            files1(i).Data = cd.getCDfile(UserPath.Text, files1(i).Sector, files1(i).Sizw)
+            files1(i).Data = cd.getCDfile(UserPath.Text, files1(i).Sector, files1(i).Size)
         Next
         Dim sec As Integer
         Dim esec As Integer

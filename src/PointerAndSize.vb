@@ -8,9 +8,9 @@ Imports Zlib.Portable.CompressionMethod
 Imports Zlib.Portable.ZlibConstants
 
 ''' <summary>
-''' Addr and Sizw are signed 32-bit and start at 0 on a new instance.
+''' Addr and Size are signed 32-bit and start at 0 on a new instance.
 ''' </summary>
 Public Class PointerAndSize
     Public Addr As Integer
-    Public Sizw As Integer
+    Public Size As Integer
 End Class

@@ -64,7 +64,7 @@ Public Class ScriptCheck
         drawSurface = New Bitmap(PictureBox1.ClientSize.Width * 5, PictureBox1.ClientSize.Height * 5)
         PictureBox1.Image = drawSurface
         UpdateCurFileDial()
-        ShowDialodID(CurDial)
+        ShowDialogID(CurDial)
     End Sub
     Sub UpdateCurFileDial()
         CurFileText.Text = "f:  " & CurFilenum + 1 & " / " & files.Count
@@ -73,7 +73,7 @@ Public Class ScriptCheck
         ' Assigning the Double rounds it: window 3 of 8 gives 37.5, stored as 38.
         ProgressBar1.Value = CurDial / OverallDial * 100
     End Sub
-    Sub ShowDialodID(id As Integer)
+    Sub ShowDialogID(id As Integer)
         Dim TXT As List(Of Byte) = RRes.Text
         CurX = 4
         CurY = 4

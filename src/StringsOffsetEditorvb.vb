@@ -187,9 +187,9 @@ OutText:
 
         If RadioFile.Checked Then 'Using fileLogic
             ' FileID.Text is converted to a list index, so "0001" selects item 1.
-            CurFile = NewISOTools.getCDfile(UserPath.Text, files1.Item(FileID.Text).Sector, files1.Item(FileID.Text).Sizw).ToArray
-            EngFile = NewISOTools.getCDfile(EngISOPath.Text, files2.Item(FileID.Text).Sector, files2.Item(FileID.Text).Sizw).ToArray
-            JapFile = NewISOTools.getCDfile(JapISOPath.Text, files3.Item(FileID.Text).Sector, files3.Item(FileID.Text).Sizw).ToArray
+            CurFile = NewISOTools.getCDfile(UserPath.Text, files1.Item(FileID.Text).Sector, files1.Item(FileID.Text).Size).ToArray
+            EngFile = NewISOTools.getCDfile(EngISOPath.Text, files2.Item(FileID.Text).Sector, files2.Item(FileID.Text).Size).ToArray
+            JapFile = NewISOTools.getCDfile(JapISOPath.Text, files3.Item(FileID.Text).Sector, files3.Item(FileID.Text).Size).ToArray
         Else 'using special location
             'Exeption for SLPS_0021 Location of [09]menu text file
             CurFile = NewISOTools.getCDfile(UserPath.Text, 28, 1816576).ToArray
@@ -458,7 +458,7 @@ OutText:
             'SaveLoader to get it in file too,
             Dim NewISOTools As New ISOTools
             If RadioFile.Checked Then
-                NewISOTools.saveCDfile(UserPath.Text, files1.Item(FileID.Text).Sector, files1.Item(FileID.Text).Sizw, CurFile)
+                NewISOTools.saveCDfile(UserPath.Text, files1.Item(FileID.Text).Sector, files1.Item(FileID.Text).Size, CurFile)
             Else
                 ' The sector and size must match the ones used in LoadBtn so the write covers
                 ' exactly what was read.
@@ -560,10 +560,10 @@ OutText:
             Exit Sub
         End If
 
-        Dim Lenght As Integer = cellValue.ToString.Length
-        CurLen.Text = "Cur. Len.: " & Lenght
+        Dim Length As Integer = cellValue.ToString.Length
+        CurLen.Text = "Cur. Len.: " & Length
 
-        If Lenght > 19 Then
+        If Length > 19 Then
             CurLen.ForeColor = Color.Red
         Else
             CurLen.ForeColor = Color.Blue
@@ -636,7 +636,7 @@ OutText:
         Dim patchCDfile As Byte()
 
         If PatchFileRadio.Checked Then
-            patchCDfile = NewISOTools.getCDfile(UserPath.Text, files1.Item(patchFileID.Text).Sector, files1.Item(patchFileID.Text).Sizw).ToArray
+            patchCDfile = NewISOTools.getCDfile(UserPath.Text, files1.Item(patchFileID.Text).Sector, files1.Item(patchFileID.Text).Size).ToArray
         Else 'using special location
             'Exeption for SLPS_0021 Location of [09]menu text file
             patchCDfile = NewISOTools.getCDfile(UserPath.Text, 28, 1816576).ToArray
@@ -660,7 +660,7 @@ OutText:
         End If
 
         If PatchFileRadio.Checked Then 'Using fileLogic
-            NewISOTools.saveCDfile(UserPath.Text, files1.Item(patchFileID.Text).Sector, files1.Item(patchFileID.Text).Sizw, patchCDfile)
+            NewISOTools.saveCDfile(UserPath.Text, files1.Item(patchFileID.Text).Sector, files1.Item(patchFileID.Text).Size, patchCDfile)
         Else 'using special location
             'Exeption for SLPS_0021 Location of [09]menu text file
             NewISOTools.saveCDfile(UserPath.Text, 28, 1816576, patchCDfile)

@@ -460,11 +460,11 @@ nextreps:
         Return rleFile
     End Function
 
-    Public Function GetBranch(ByRef CurDickBranch As DictElem, ByRef fil As List(Of Byte), ByRef c As Integer, ByRef curLevel As Integer)
+    Public Function GetBranch(ByRef CurDictBranch As DictElem, ByRef fil As List(Of Byte), ByRef c As Integer, ByRef curLevel As Integer)
         Dim curByte As Byte = fil(c + curLevel)
-        Dim NextDictBranch As DictElem = CurDickBranch.elems.Find(Function(x) (x.Byt = curByte))
+        Dim NextDictBranch As DictElem = CurDictBranch.elems.Find(Function(x) (x.Byt = curByte))
         Dim ret
-        Dim CurrentListOfIndexes As List(Of Integer) = CurDickBranch.Indexes
+        Dim CurrentListOfIndexes As List(Of Integer) = CurDictBranch.Indexes
         If NextDictBranch.Indexes.Count > 1 Then
             curLevel += 1
             ret = GetBranch(NextDictBranch, fil, c, curLevel)
@@ -490,7 +490,7 @@ nextreps:
 
 
         For c = 0 To fil.Count - 1
-            Dim dicktitude = dict
+            Dim curList = dict
             CurLevel = 1
             ' Trie depth is capped at 130 bytes, the longest copy one back-reference can express
             ' (255-125).
@@ -504,17 +504,17 @@ nextreps:
             For i = 0 To scanDepth - 1
 
                 Dim filVal = fil(c + i)
-                CurElem = dicktitude.Find(Function(x) x.Byt = filVal)
+                CurElem = curList.Find(Function(x) x.Byt = filVal)
                 If IsNothing(CurElem) Then
                     Dim newElem As DictElem = New DictElem With {.Byt = filVal, .Indexes = New List(Of Integer) From {c}}
-                    dicktitude.Add(newElem)
-                    dicktitude = dicktitude.Last.elems
+                    curList.Add(newElem)
+                    curList = curList.Last.elems
                     Continue For
                 End If
 
                 CurElem.Indexes.add(c)
                 CurElem.lvl = CurLevel
-                dicktitude = CurElem.elems
+                curList = CurElem.elems
 
             Next
             'store repeation patterns ever! at c find all the patterns consecutive!
