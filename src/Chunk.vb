@@ -72,9 +72,7 @@ Public Class pngImage
         Dim retCol = New Integer(2) {}
         ' An index past the table gives black, (0, 0, 0).
         If ind > bytes.Count - 1 Then Return retCol
-        Dim s As Integer = 0
         Dim cRaw As Integer = bytes(ind) + CInt(bytes(ind + 1)) * 256
-        s = cRaw And &H1
         ' Each 5-bit field is multiplied by 8, so 31 becomes 248 and white comes out as (248, 248,
         ' 248). Bit 15 takes no part in the colour.
         Dim b As Integer = ((cRaw And &H7C00) >> 10) * 8
@@ -253,9 +251,7 @@ Public Class pngImage
     Function GetColFrom1555(ByRef bytes() As Byte, ind As Integer)
         ' Two bytes are needed at ind; otherwise black is returned.
         If ind > UBound(bytes) - 1 Then Return New Integer() {0, 0, 0}
-        Dim s As Integer
         Dim cRaw As Int16 = BitConverter.ToInt16(bytes, ind)
-        s = cRaw And &H1
         Dim b = ((cRaw And &H7C00) >> 10) * 8
         Dim g = ((cRaw And &H3E0) >> 5) * 8
         Dim r = ((cRaw And &H1F) >> 0) * 8
@@ -291,7 +287,6 @@ Public Class pngImage
         Dim tmpDat As List(Of Byte) = GetChunk("IHDR").Data
         Width = Read32bitNumBE(tmpDat, 0)
         Height = Read32bitNumBE(tmpDat, 4)
-        Dim paletteChunk As Chunk = GetChunk("PLTE")
         If form1.imp4bit.Checked Then
             bit = 4
         ElseIf form1.Imp8bit.Checked Then

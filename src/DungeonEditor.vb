@@ -176,7 +176,6 @@ Public Class DungeonEditor
             Next
         End If
 
-        Dim maxSize As Integer = files1(ID.Text).Size
         ' The pack is written only if it fits the original size, so following data on the image is
         ' not overwritten.
         If fullFileTxt.Count <= files1(ID.Text).Size Then

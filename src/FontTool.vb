@@ -6,8 +6,7 @@ Public Class FontTools
 
     Dim drawSurface As Bitmap
     Public Sub convertTo16()
-        Dim byt(), by10, by11, by12, by13, c As Byte
-        Dim ad As Integer
+        Dim byt(), by10, by11, by12, by13 As Byte
         Dim sl As New List(Of Byte)
 
         Dim m As Integer = 0
@@ -47,7 +46,7 @@ Public Class FontTools
     End Sub
 
     Public Sub ConvertTo12()
-        Dim m, a2, b2 As Integer
+        Dim m As Integer
         Dim j As Integer
         Dim byt() As Byte
         Dim sl As New List(Of Byte)
@@ -65,7 +64,7 @@ Public Class FontTools
 
         sl.AddRange(byt.ToList)
 
-        Dim b3, b4, b5, b6 As Byte
+        Dim b3, b4, b5 As Byte
         Dim byt4() As Byte = My.Computer.FileSystem.ReadAllBytes(Form1.WorkDir.Text & "/WatchMyFont.bin")
 
         ' This reverses convertTo16: 4 bytes in, 3 out, with a step of 4. After every sixth pass
@@ -135,7 +134,6 @@ Public Class FontTools
         Dim F8 As New List(Of List(Of Byte))
         ' The 16x16 font as convertTo16 writes it.
         Dim byr As List(Of Byte) = My.Computer.FileSystem.ReadAllBytes(Form1.WorkDir.Text & "/Export/WatchMyFont.bin.bak").ToList
-        Dim xl As Integer = byr.Count / 32
         For i As Integer = 0 To byr.Count - 32 Step 32
             Dim ia As New List(Of Byte)
             ia.AddRange(byr.GetRange(i, 32))
@@ -179,7 +177,6 @@ ct:
         Next
         Dim sz As Size = Form1.PictureBox1.Size
 
-        Dim bt, bt2, bt1 As Byte
         ' BitArray numbers bits from the lowest bit of each byte up. Reversing the bits first
         ' makes index x + 16*y the pixel at column x, row y.
         Dim bf1 As New BitArray(bf.ToArray)
@@ -239,7 +236,6 @@ Public Class ISOTools
         If Not Form1.Mode2352.Checked Then
             Dim cSec As Integer = FileSize \ 2048
             If (FileSize Mod 2048) > 0 Then cSec += 1
-            Dim by As Integer = 2048
             For i As Integer = StartSector To cSec + StartSector - 1
                 ' Skips the 24-byte sync, header and subheader to reach the 2048 user-data bytes
                 ' of each raw 2352-byte sector. Whole sectors are read, so a FileSize of 5000

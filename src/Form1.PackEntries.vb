@@ -62,7 +62,6 @@ Partial Public Class Form1
         If NotDeconstr.Checked = True Then Exit Sub
         SelBinFiles.Items.Clear()
         binFile = New List(Of rleFile)
-        Dim BinFilecount As Integer
         If UBound(Bytes) > -1 Then
             ' The first header must have a type of 0-3 and a compression of 0-2, matching the name
             ' lists in ShowFileSectors, which index by these values.
@@ -72,7 +71,6 @@ Partial Public Class Form1
             End If
         End If
         Dim sectors As Integer = 0
-        Dim sectorofs As Integer = 0
         Dim skipBytes As Integer = 0
         Do
             Dim newFile As New rleFile

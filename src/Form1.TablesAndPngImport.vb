@@ -210,7 +210,6 @@ Partial Public Class Form1
         For i = 181 To 577
             ' The name follows the pattern read back by PNGimport, for example 0181_08_0_8_E.
             Dim SavePath As String = ExportBinPath.Text & "0" & i & "_08_0_8" & vbz
-            Dim outp As Byte() = New Byte(0) {}
 
             Dim file1 = iso.getCDfile(rpath, files1(i).Sector, files1(i).Size)
 
@@ -282,7 +281,6 @@ Partial Public Class Form1
             MsgBox("YOU CAN IMPORT ONLY IN USER ISO!!!")
             Exit Sub
         End If
-        Dim st As New ScriptTools
         Dim EntryBytes As New List(Of Byte)
 
         For Each fil In OpenFileDialog1.FileNames
@@ -410,7 +408,6 @@ Partial Public Class Form1
         ' Reads the title strings from file 1126, starting at &H35EC.
         Dim d = iso.getCDfile(UserPath.Text, files1(1126).Sector, files1(1126).Size)
         Dim t As Integer = &H35EC
-        Dim happym As Integer = &H3F7D
         TGrid.Rows.Clear()
         Dim str = ""
         Do

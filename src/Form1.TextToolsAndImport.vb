@@ -10,10 +10,9 @@ Partial Public Class Form1
                            Write As Boolean)
         ' Reads or writes exactly one byte at address. The read shows it in decimal.
         Dim userF = UserPath.Text
-        Dim textb = textbox
         If Not IO.File.Exists(userF) Then MsgBox("USER BIN NOT FOUND!", MsgBoxStyle.Critical) : Exit Sub
         If Write = True Then
-            If Not IsNumeric(textb.Text) Then MsgBox("Not Numeric textBox!", MsgBoxStyle.Critical) : Exit Sub
+            If Not IsNumeric(textbox.Text) Then MsgBox("Not Numeric textBox!", MsgBoxStyle.Critical) : Exit Sub
         End If
         ' Using closes the file also when a read past its end or a value outside 0-255 throws.
         If Write = False Then
@@ -21,7 +20,7 @@ Partial Public Class Form1
                 Dim reader As BinaryReader = New BinaryReader(fs)
                 reader.BaseStream.Position = address
                 Dim smplowbyte = reader.ReadBytes(1)
-                textb.Text = smplowbyte(0)
+                textbox.Text = smplowbyte(0)
                 reader.Dispose()
             End Using
         Else
@@ -29,7 +28,7 @@ Partial Public Class Form1
                 Dim writer As BinaryWriter = New BinaryWriter(fs)
                 writer.BaseStream.Position = address
                 ' Values outside 0-255 throw here.
-                Dim newlow() As Byte = {Convert.ToByte(textb.Text)}
+                Dim newlow() As Byte = {Convert.ToByte(textbox.Text)}
                 writer.Write(newlow, 0, 1)
                 writer.Dispose()
             End Using

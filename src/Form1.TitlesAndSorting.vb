@@ -48,7 +48,7 @@ Partial Public Class Form1
         Next
         ' The area holds &H9A1 (2465) bytes. Old bytes after the new text are left in place.
         If textEnd - textStart - bytelist.Count < 0 Then
-            MsgBox("Error. Not enought bytes = " & textEnd - &H35EC - bytelist.Count)
+            MsgBox("Error. Not enought bytes = " & textEnd - textStart - bytelist.Count)
             Exit Sub
         End If
         For i = 0 To bytelist.Count - 1
@@ -82,7 +82,6 @@ Partial Public Class Form1
         Dim PathTitle = "D:\Games\PSX\Persona.2.Innocent.Sin\Export\1126_TITLES\Titles.txt"
         Dim strin As String = ""
         For Each row In TGrid.Rows
-            Dim cell As DataGridViewCell = TGrid.CurrentCell
             ' Any empty cell aborts before the file is written.
             If IsNothing(row.Cells(0).Value) Then
                 MsgBox("Error reading tgable! Pleasem, resave!")

@@ -185,7 +185,6 @@ skipOne:
 
     End Sub
     Sub DrawChar(chr As Integer)
-        Dim chtool As FontTools = New FontTools
         ' Glyphs start at byte 1152 and take 18 bytes each, so glyph 2 starts at 1188.
         Dim address As Integer = 1152 + 18 * chr
         ' Each 3-byte group holds two 12-pixel rows, least significant bit leftmost. row1 gives

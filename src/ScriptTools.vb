@@ -310,7 +310,6 @@ Public Class ScriptTools
                                     ' runs are packed as {length, 20} plus the bytes.
                                     If Form1.NewTextMODE.Checked Then
                                         Dim TempBlock As New List(Of Byte)
-                                        Dim tb As Byte = &H1
                                         Do
                                             If Asc(ln(curS)) < &H20 Or Asc(ln(curS)) = &H5B Then
                                                 ' Steps back because curS is advanced once more
@@ -346,7 +345,6 @@ Public Class ScriptTools
                                 MsgBox("Pointers dont match text!" & vbCrLf & inputJfile & vbCrLf & "EODs: " & Textcounter + 1 & " <> pointers: " & TextPointers.Count)
                             End If
                             mainList.AddRange(TextBlock)
-                            Dim finalArr() As Byte = mainList.ToArray
 
                             My.Computer.FileSystem.WriteAllBytes(inputJfile & ".TRNSL", mainList.ToArray(), False)
                         End If
@@ -665,7 +663,6 @@ Public Class ScriptTools
         Next
         'Читаем таблицу ССЫЛОК на текст
 
-        Dim POint As Double = (Res.ScriptTablePointer - Res.RefsTablePointer / 8)
 
         ' Each entry is 8 bytes: a code word and a value word. When the code's low three bytes are
         ' 13 00 00, the value is the file offset of a 32-bit text offset. Both words are kept for
@@ -719,7 +716,6 @@ Public Class ScriptTools
     Function GenerateMenu(ByRef txt() As String) 'собираем меню из массива строк
         Dim outb As New List(Of Byte)
         If Form1.addRLEheader.Checked Then outb.AddRange({1, 0, 0, 0, 0, 0, 0, 0})
-        Dim TextsCount = UBound(txt) + 1
         outb.AddRange(BitConverter.GetBytes(UBound(txt) + 1).ToList())
 
         For j = 0 To UBound(txt)
@@ -1133,7 +1129,6 @@ Public Class ScriptTools
                     sgl = True
                 End If
                 Dim TempBlock As New List(Of Byte)
-                Dim tb As Byte = &H1
                 Do
                     If Asc(ln(curS)) < &H20 Or Asc(ln(curS)) = &H5B Then
                         curS -= 1
@@ -1391,7 +1386,6 @@ Public Class ScriptTools
                 curS += 1
             Else
                 Dim TempBlock As New List(Of Byte)
-                Dim tb As Byte = &H1
                 Do
                     If Asc(ln(curS)) < &H20 Or Asc(ln(curS)) = &H5B Then
                         curS -= 1

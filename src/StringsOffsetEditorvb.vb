@@ -107,7 +107,6 @@ OutText:
 
             Else
                 Dim temp As New List(Of Byte)
-                Dim tempcount As Byte = 1
 
                 While 1
 
@@ -206,9 +205,7 @@ OutText:
         ' Offset. A count of 3 gives a 16-byte table.
         Dim linesOffsetsCount As Integer = BitConverter.ToInt32(CurFile, Offset.Text)
         Dim cursor As Double = (Offset.Text + 4) 'Start of strings offs table
-        Dim CurlinesOffset As Integer = 0
 
-        Dim CurTextOffset = 0
         DataGridView1.Rows.Clear()
         For i = 0 To linesOffsetsCount - 1
             Dim EngStr = ""
@@ -588,7 +585,6 @@ OutText:
 
         For Each row In DataGridView1.Rows
 
-            Dim currentCell As DataGridViewCell = DataGridView1.CurrentCell
             ' One Nothing cell aborts the whole save before anything is written.
             If IsNothing(row.Cells(1).Value) Then
                 MsgBox("Error reading tgable! Pleasem, resave!")

@@ -244,7 +244,6 @@ nextreps:
             Dim curByte = file1(i)
             Dim lookbackByte As Byte = 0
             Dim countRepeats As Byte
-            Dim offsetRepeats As Byte
 
             Dim curList As List(Of DictElem) = Dictionary
             Dim curELEM As DictElem = curList.Find(Function(x) x.Byt = curByte)
@@ -279,7 +278,6 @@ nextreps:
                 ' The reset is needed because VB locals declared in a loop body without an
                 ' initializer keep the previous pass's value.
                 countRepeats = 0
-                offsetRepeats = 0
 
                 For Each rep As RepeatElem In repeatPattern
                     If rep.index < i And i < rep.index + rep.Repeat Then
@@ -382,7 +380,6 @@ nextreps:
         For i = 0 To file1.Count - 1
             Dim curByte = file1(i)
             Dim countRepeats As Byte = 0
-            Dim offsetRepeats As Byte = 0
 
             For Each rep In repeatPattern
                 If rep.index = i Then
