@@ -164,7 +164,7 @@ Public Class DungeonEditor
         For Each item In Form1.binFile
             fullFileTxt.AddRange(item.Bytes)
             For Lc As Integer = 1 To item.BytesAfter
-                fullFileTxt.Add(CByte(0))
+                fullFileTxt.Add(0)
             Next
         Next
 
@@ -172,7 +172,7 @@ Public Class DungeonEditor
             ' Pads to a whole 2048-byte sector. For example, 5000 bytes get 1144 zeros and become
             ' 6144.
             For Lc As Integer = 1 To (&H800 - (fullFileTxt.Count Mod &H800))
-                fullFileTxt.Add(CByte(0))
+                fullFileTxt.Add(0)
             Next
         End If
 
@@ -210,7 +210,7 @@ Public Class DungeonEditor
         Next
         'Fill first
         For Lc As Integer = 0 To maxBytes - str.Length - 3
-            fullBuff.Add(CByte(0))
+            fullBuff.Add(0)
         Next
 
         For Lc As Integer = 0 To maxBytes - 1
